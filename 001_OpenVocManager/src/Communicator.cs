@@ -1,0 +1,147 @@
+using System;
+using System.Net;
+using System.Net.Sockets;
+using System.Text;
+
+namespace OpenVocManager
+{
+    class Communicator
+    {
+        public Socket client;
+        private IPAddress ipAddress; 
+        private IPEndPoint remoteEP;
+        static String response = String.Empty;
+
+        public int Port;
+        public bool isConnected;
+
+        public event EventHandler<OnLineReceivedEventArgs> LineReceived;
+
+        public Communicator(String host, int port)
+        {
+            this.Port = port;
+            // Parse accepts only a literal IP address, not a host name, and throws on anything
+            // else.
+            this.ipAddress = IPAddress.Parse(host);
+            this.remoteEP = new IPEndPoint(ipAddress,this.Port);
+            this.client = new Socket(AddressFamily.InterNetwork,
+                SocketType.Stream, ProtocolType.Tcp);
+        }
+
+        public void Connect()
+        {
+            try
+            {
+                if (client != null) {
+                    client.BeginConnect(remoteEP,
+                        new AsyncCallback(ConnectCallback), client);
+                }
+            }
+            catch (Exception)
+            {
+                throw;
+            }
+        }
+
+        private void ConnectCallback(IAsyncResult ar)
+        {
+            try
+            {
+                // The flag is set before EndConnect, so it reads true even when the connection
+                // attempt fails.
+                this.isConnected = true;
+                client.EndConnect(ar);
+                Receive(client); 
+            }
+            catch (Exception)
+            {
+            }
+        }
+
+        public void Receive(Socket client)
+        {
+            try
+            {
+                // Create the state object.  
+                StateObject state = new StateObject();
+                client.BeginReceive(state.buffer, 0, 1024, 0,
+                    new AsyncCallback(ReceiveCallback), state);
+            }
+            catch (Exception)
+            {
+            }
+        }
+
+        private void ReceiveCallback(IAsyncResult ar)
+        {
+            try
+            {
+                StateObject state = (StateObject)ar.AsyncState;
+                int bytesRead = client.EndReceive(ar);
+
+                if (bytesRead > 0)
+                {
+                    // Bytes are decoded as ASCII and appended, so the builder keeps growing across
+                    // reads and is never cleared.
+                    state.sb.Append(Encoding.ASCII.GetString(state.buffer, 0, bytesRead));
+                    // The next read is queued before raising the event, so handlers may run while
+                    // another receive is already pending.
+                    client.BeginReceive(state.buffer, 0, 1024, 0,
+                        new AsyncCallback(ReceiveCallback), state);
+
+                    // Each raise passes the whole text received so far, not just the new bytes; a
+                    // single character is never reported.
+                    if (state.sb.Length > 1)
+                    {
+                        response = state.sb.ToString();
+                        this.OnLineReceived(response);
+                    }
+                }
+                else
+                {
+                    if (state.sb.Length > 1)
+                    {
+                        response = state.sb.ToString();
+                        this.OnLineReceived(response);
+                    }
+                }
+            }
+            catch (Exception)
+            {
+            }
+        }
+
+        public void Send(Socket client, String data)
+        {
+            // Non-ASCII characters are sent as replacement bytes, since ASCII covers only 0 to
+            // 127.
+            byte[] byteData = Encoding.ASCII.GetBytes(data);
+
+            client.BeginSend(byteData, 0, byteData.Length, 0,
+                new AsyncCallback(SendCallback), client);
+        }
+
+        private void SendCallback(IAsyncResult ar)
+        {
+            try
+            {
+                client.EndSend(ar);
+            }
+            catch (Exception)
+            {
+            }
+        }
+
+
+        protected virtual void OnLineReceived(String line)
+        {
+            // Copying the delegate first keeps an unsubscribe between the check and the call from
+            // causing a null call.
+            var handler = LineReceived;
+            if (handler != null)
+            {
+                handler(this, new OnLineReceivedEventArgs(line));
+            }
+        }
+    }
+}

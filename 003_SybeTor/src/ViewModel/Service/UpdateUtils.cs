@@ -1,0 +1,26 @@
+using System;
+using System.Net.Http;
+using System.Threading.Tasks;
+
+namespace SybeTor.ViewModel.Service
+{
+    public static class UpdateUtils
+    {
+        public static async Task<String> CheckAppUpdate() {
+            string version = String.Empty;
+
+            await Task.Run(async () => {
+                using (HttpClient client = new HttpClient())
+                {
+                    // The whole response body is taken as the version string, unparsed and
+                    // untrimmed.
+                    String response = await client.GetStringAsync("https://updates.example/sybetor_windows_get_last_version.php?os=windows_ovpn").ConfigureAwait(false);
+                    version = response;
+                }
+            });
+
+            return version;
+
+        }
+    }
+}
