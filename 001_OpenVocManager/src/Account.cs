@@ -9,7 +9,8 @@ namespace OpenVocManager
         public enum AccountLastAnswer
         {
             OK,
-            KO
+            KO,
+            Null
         }
 
         private string username;

@@ -81,21 +81,24 @@ namespace OpenVocManager
 
                 if (bytesRead > 0)
                 {
-                    // Bytes are decoded as ASCII and appended, so the builder keeps growing across
-                    // reads and is never cleared.
+                    // Bytes are decoded as ASCII and appended; each complete line is taken out, so
+                    // the builder keeps only an unfinished line for the next read.
                     state.sb.Append(Encoding.ASCII.GetString(state.buffer, 0, bytesRead));
-                    // The next read is queued before raising the event, so handlers may run while
-                    // another receive is already pending.
+                    string[] lines = state.sb.ToString().Split('\n');
+                    state.sb.Clear().Append(lines[lines.Length - 1]);
+
+                    // Each complete line is raised once, without its line end; a single character
+                    // is never reported.
+                    for (int i = 0; i < lines.Length - 1; i++)
+                    {
+                        response = lines[i].TrimEnd('\r');
+                        if (response.Length > 1)
+                            this.OnLineReceived(response);
+                    }
+                    // The next read is queued after raising the lines, so they reach handlers in
+                    // the order they came.
                     client.BeginReceive(state.buffer, 0, 1024, 0,
                         new AsyncCallback(ReceiveCallback), state);
-
-                    // Each raise passes the whole text received so far, not just the new bytes; a
-                    // single character is never reported.
-                    if (state.sb.Length > 1)
-                    {
-                        response = state.sb.ToString();
-                        this.OnLineReceived(response);
-                    }
                 }
                 else
                 {
@@ -119,6 +122,15 @@ namespace OpenVocManager
 
             client.BeginSend(byteData, 0, byteData.Length, 0,
                 new AsyncCallback(SendCallback), client);
+        }
+
+        public void Disconnect()
+        {
+            // A closed socket cannot connect again, so a fresh one is made for the next Connect.
+            this.isConnected = false;
+            client.Close();
+            this.client = new Socket(AddressFamily.InterNetwork,
+                SocketType.Stream, ProtocolType.Tcp);
         }
 
         private void SendCallback(IAsyncResult ar)

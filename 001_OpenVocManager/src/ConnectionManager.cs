@@ -131,7 +131,6 @@ namespace OpenVocManager
 
 					// create the IKEv2 entries
 					entry = RasEntry.CreateVpnEntry(ConnectionName, VpnServer.SelectedIP, RasVpnStrategy.IkeV2Only, RasDevice.Create(ConnectionName, RasDeviceType.Vpn), allUsers: true);
-					PhoneBook.Entries.Add(entry);
 					Dialer.EntryName = entry.Name;
 					entry.Options.ReconnectIfDropped = true;
 
@@ -148,6 +147,8 @@ namespace OpenVocManager
 
 					// choose an encryption type :p
 					entry.EncryptionType = RasEncryptionType.Require;
+					// the phonebook keeps the entry as it is when added
+					PhoneBook.Entries.Add(entry);
 
 					// set the user credentials
 					// update the credentials of the entry
@@ -290,6 +291,7 @@ namespace OpenVocManager
 
 		private void UtilsHelper_silentInstallComplete(object sender, EventArgs e)
 		{
+			ovpnBin = AppDomain.CurrentDomain.BaseDirectory + "ovpn\\bin\\openvpn.exe";
 			ConnectVpn();
 		}
 

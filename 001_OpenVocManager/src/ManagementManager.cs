@@ -7,7 +7,7 @@ namespace OpenVocManager
 	{
 		public event EventHandler<OnLineReceivedEventArgs> NewLineReceived;
 
-		private TcpClientAsync client;
+		private Communicator client;
 
 		private string Host;
 		private int Port;
@@ -16,7 +16,7 @@ namespace OpenVocManager
 		{
 			Host = host;
 			Port = port;
-			client = new TcpClientAsync(host, port);
+			client = new Communicator(host, port);
 			client.LineReceived += Client_LineReceived;
 
 		}
@@ -28,7 +28,7 @@ namespace OpenVocManager
 
 		public bool isConnected()
         {
-			return client.IsConnected();
+			return client.isConnected;
 		}
 		public void Disconnect()
 		{
@@ -42,7 +42,8 @@ namespace OpenVocManager
 
 		public void sendMessage(string msg)
         {
-			client.Send(msg);
+			// The management interface runs a command at each line end.
+			client.Send(client.client, msg + "\n");
 		}
 
 		protected virtual void OnNewLineReceived(string line)

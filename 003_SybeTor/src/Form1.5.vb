@@ -101,7 +101,7 @@ Partial Public Class Form1
 
         ' Icon Check 13 - Singapore
         If entryname = "Vpn-SG" Then
-            Me.lblindia.ForeColor = System.Drawing.Color.LimeGreen
+            Me.lblsingapore.ForeColor = System.Drawing.Color.LimeGreen
             Me.IPToolStripMenuItem.Image = My.Resources.Resources.flag_singapore
             If Me.IPToolStripMenuItem.Visible = False Then Me.IPToolStripMenuItem.Visible = True
         End If

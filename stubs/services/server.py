@@ -171,6 +171,10 @@ class Handler(BaseHTTPRequestHandler):
                 (down.add if flag == "1" else down.discard)(h)
                 now = sorted(down)
             return self.reply("down: " + " ".join(now))
+        if path == "/test/secret":       # the shared secret the account service expects
+            global PWD_HASH
+            PWD_HASH = hashlib.md5(q.get("value", SECRET).encode("utf-8")).hexdigest()
+            return self.reply("ok")
         self.reply("not found", 404)
 
     def log_message(self, fmt, *args):

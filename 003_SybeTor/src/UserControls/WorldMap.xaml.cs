@@ -17,6 +17,11 @@ namespace SybeTor.UserControls
             InitializeComponent();
             ConnectionManager.Instance.Connected += Instance_Connected;
             ConnectionManager.Instance.Disconnected += Instance_Disconnected;
+            foreach (Path path in MapGrid.Children)
+            {
+                path.MouseEnter += (s, e) => UpdateMapUI(path.Name, true);
+                path.MouseLeave += (s, e) => UpdateMapUI(path.Name, false);
+            }
         }
 
         private void Instance_Disconnected(object sender, EventArgs e)
@@ -57,7 +62,7 @@ namespace SybeTor.UserControls
         {
             // While connected, the connected country stays green, so hover in or out never
             // recolours it.
-            if (ConnectionManager.Instance.State == OpenVocManager.State.VPNConnectionState.CONNECTED)
+            if (ConnectionManager.Instance.State == OpenVocManager.State.VPNConnectionState.Connected)
             {
                 //green
                 if (ConnectionManager.Instance.VpnServer == null ||

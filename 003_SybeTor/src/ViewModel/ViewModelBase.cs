@@ -1,4 +1,3 @@
-using MahApps.Metro.Controls.Dialogs;
 using Newtonsoft.Json;
 using OpenVocManager;
 using OpenVocManager.State;
@@ -242,7 +241,7 @@ namespace SybeTor.ViewModel
                     {
                        
 
-                        if (Account == null)
+                        if (Account.Username == null)
                         {
                             showMessage("Unable to get your account info. Please check your network connection, refresh the account and try again.");
                             return;
@@ -473,7 +472,7 @@ namespace SybeTor.ViewModel
         /// </summary>
         private async void RefreshAccountinfoUI(string macAddress)
         {
-            await b1Manager.GetAccountAsync((account, result, error) =>
+            await b1Manager.GetAccountAsync(macAddress, (account, result, error) =>
             {
                 if (result && account != null)
                 {
@@ -654,9 +653,13 @@ namespace SybeTor.ViewModel
         /// </summary>
         private void showMessage(string message)
         {
-            DialogContent = new View.Dialogs.MessageDialog();
-            IsDialogOpen = true;
-            DialogMessage = message;
+            // The timed refresh calls back on a pool thread: the dialog is made on the UI thread.
+            Application.Current.Dispatcher.Invoke(() =>
+            {
+                DialogContent = new View.Dialogs.MessageDialog();
+                IsDialogOpen = true;
+                DialogMessage = message;
+            });
         }
         public object DialogContent
         {

@@ -72,8 +72,7 @@ namespace SybeTor.ViewModel.Service
                                 String usernameValue;
                                 if ((usernameValue = node.InnerText) != null && usernameValue.Length > 0)
                                 {
-                                    // The "username" element is stored as the activation code.
-                                    account.ActivationCode = usernameValue;
+                                    account.Username = usernameValue;
                                 }
                                 break;
 
@@ -90,7 +89,7 @@ namespace SybeTor.ViewModel.Service
                                 String expiryValue;
                                 if ((expiryValue = node.InnerText) != null && expiryValue.Length > 0)
                                 {
-                                    account.ExpiringDate = expiryValue;
+                                    account.Dtexpiry = expiryValue;
                                 }
 
                                 break;

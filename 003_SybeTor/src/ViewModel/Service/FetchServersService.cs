@@ -73,7 +73,7 @@ namespace SybeTor.ViewModel.Service
                                         {
                                             // A server may list several IPADDRESS elements; all
                                             // are collected.
-                                            server.IPAddressList.Add(reader.Value.Trim());
+                                            server.IpList.Add(reader.Value.Trim());
                                         }
 
                                         break;
@@ -99,7 +99,7 @@ namespace SybeTor.ViewModel.Service
                                                     {
                                                         // Servers without any address are dropped from the
                                                         // result.
-                                                        if (server.IPAddressList.Count == 0)
+                                                        if (server.IpList.Count == 0)
                                                         {
                                                             break;
                                                         }
@@ -111,7 +111,7 @@ namespace SybeTor.ViewModel.Service
 
                                                         if (__country != null)
                                                         {
-                                                            __country.ServerList.Add(server);
+                                                            __country.Servers.Add(server);
                                                             // These breaks only leave the inner nation loop; if
                                                             // a nation appears under several keys the same
                                                             // server is added to each.
@@ -119,7 +119,7 @@ namespace SybeTor.ViewModel.Service
                                                         }
 
                                                         __country = new Country(entry.Key);
-                                                        __country.ServerList.Add(server);
+                                                        __country.Servers.Add(server);
                                                         _countries.Add(__country);
                                                         break;
                                                     }

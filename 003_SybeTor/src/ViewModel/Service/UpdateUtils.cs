@@ -1,6 +1,7 @@
 using System;
 using System.Net.Http;
 using System.Threading.Tasks;
+using SybeTor.Properties;
 
 namespace SybeTor.ViewModel.Service
 {
@@ -14,7 +15,7 @@ namespace SybeTor.ViewModel.Service
                 {
                     // The whole response body is taken as the version string, unparsed and
                     // untrimmed.
-                    String response = await client.GetStringAsync("https://updates.example/sybetor_windows_get_last_version.php?os=windows_ovpn").ConfigureAwait(false);
+                    String response = await client.GetStringAsync(Settings.UpdateUrl).ConfigureAwait(false);
                     version = response;
                 }
             });

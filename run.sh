@@ -1,0 +1,23 @@
+#!/bin/sh
+# bash run.sh test   builds every part and runs every test
+# bash run.sh start  builds and starts the Visual Basic client with the stand-ins of stubs/
+# Both set up and start the services stand-in (root: /etc/hosts, CA) and, without a display, Xvfb.
+set -eu
+cd "$(dirname "$0")"
+export MONO_IOMAP=all SYBETOR_PROGRAMS=/tmp/sybetor-programs
+export PATH="$SYBETOR_PROGRAMS:$PATH"
+bash stubs/services/setup.sh
+bash stubs/services/start.sh
+sh stubs/programs/build.sh "$SYBETOR_PROGRAMS"
+if [ -z "${DISPLAY:-}" ]; then
+    export DISPLAY=:99
+    pgrep -f "Xvfb $DISPLAY" >/dev/null || { Xvfb "$DISPLAY" -screen 0 1024x768x24 -nolisten tcp >/dev/null 2>&1 & sleep 2; }
+fi
+case "${1:-test}" in
+    test)
+        dotnet build SybeTor.slnx
+        dotnet test SybeTor.slnx --no-build ;;
+    start)
+        dotnet build 003_SybeTor/src/App.vbproj
+        cd 003_SybeTor/src/bin/App/Debug/net48 && exec mono App.exe ;;
+esac
