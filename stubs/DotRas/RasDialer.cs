@@ -1,5 +1,5 @@
 // Stand-in for DotRas (Windows Remote Access Service); no tunnel is made.
-// DialAsync plays a few dial steps on a background thread (about 40 ms each) and then reports the
+// DialAsync plays a few dial steps on a background thread (about 150 ms each, so a dial takes about a second and the client's 500 ms status timer sees its steps) and then reports the
 // result: an error when the entry is not in the phone book at PhoneBookPath or no Credentials
 // were given, a connection otherwise. Events go through SynchronizingObject when one is set.
 
@@ -12,7 +12,7 @@ namespace DotRas
 {
     public class RasDialer : Component
     {
-        private const int StepMilliseconds = 40;
+        private const int StepMilliseconds = 150;
 
         private static readonly RasConnectionState[] steps =
         {

@@ -47,6 +47,10 @@ namespace SybeTorWpfTests
                     context.Response.Close();
                 }
             });
+            // The account's key is written into the "config" folder the installed program ships with,
+            // named as UtilsHelper names it (BaseDirectory + @"config\server.key"; this domain's
+            // BaseDirectory has no trailing separator, and MONO_IOMAP=all makes the backslash a separator).
+            Directory.CreateDirectory(AppDomain.CurrentDomain.BaseDirectory + "config");
             Settings.ServersUrl = url + "servers";
             Settings.AccountUrl = url + "account?macaddress=";
             Settings.IpUrl = url + "ip";
