@@ -513,17 +513,17 @@ Partial Public Class Form1
 
     Private Sub Panel1_MouseWheel(ByVal sender As Object, ByVal e As MouseEventArgs) Handles Panel1.MouseWheel
 
-        If Panel1.Bounds.Contains(e.Location) Then
-            Dim x As Integer = Panel1.HorizontalScroll.Value
+        If Panel1.ClientRectangle.Contains(e.Location) Then
+            Dim x As Integer = Panel1.VerticalScroll.Value
 
 
             ' Each wheel event moves the position by Sensitivity, whatever the size of Delta. For
             ' example, with Sensitivity 20, one notch up (Delta +120) lowers x by 20.
             x -= Math.Sign(e.Delta) * Sensitivity
 
-            ' The value is clamped between 0 and the form's VerticalScroll.Maximum.
+            ' The value is clamped between 0 and the panel's VerticalScroll.Maximum.
             x = Math.Max(0, x)
-            x = Math.Min(x, VerticalScroll.Maximum)
+            x = Math.Min(x, Panel1.VerticalScroll.Maximum)
             Panel1.AutoScrollPosition = New Point(Panel1.AutoScrollPosition.X, x)
             Panel1.Invalidate()
 
