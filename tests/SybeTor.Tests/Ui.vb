@@ -2,6 +2,9 @@ Imports System.Reflection
 Imports System.Threading
 Imports DotRas
 
+' One client window at a time: the tests share the UI thread, the account and the phone book.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>
 ''' Runs the client's Form1 on one UI thread with its own message loop, as the program does, and
 ''' closes each message box the client opens, keeping its text. Each test starts a new Form1.
