@@ -8,7 +8,7 @@ Public Class StartupTests
     Public Sub StartFillsTheWindowFromTheServices()
         Using ui As New Ui("FREE")
             Dim f = ui.Form
-            Dim line = Ui.Account(Ui.Mac, "FREE", Date.Today.AddDays(7).ToString("yyyy-MM-dd"))
+            Dim line = ui.AccountLine
             Assert.True(Ui.Get(Function() f.Visible AndAlso Not Application.OpenForms.Cast(Of Form).Any(Function(x) TypeOf x Is SybeTor.initial_loading)))
             Assert.Equal(Ui.Res("USA"), Ui.Get(Function() f.lblusa.Text))
             Assert.Equal(Ui.Res("Panama"), Ui.Get(Function() f.lblpanama.Text))

@@ -16,6 +16,8 @@ Public Class Ui
     Private Shared marshal As Control
     Public Shared ReadOnly Boxes As New List(Of String)
     Public Form As SybeTor.Form1
+    ''' <summary>The services' account line for this machine, when the test set the account.</summary>
+    Public AccountLine As String
 
     ''' <summary>Started from the first instance, not from a type initializer, which the UI thread would wait for.</summary>
     Private Shared Sub StartUiThread()
@@ -40,7 +42,7 @@ Public Class Ui
         StartUiThread()
         Boxes.Clear()
         If Mac = "" Then Run(Sub() Call New SybeTor.Form1().GetMACAddress())
-        If subscription IsNot Nothing Then Account(Mac(), subscription, If(expiry, Date.Today.AddDays(7).ToString("yyyy-MM-dd")))
+        If subscription IsNot Nothing Then AccountLine = Account(Mac(), subscription, If(expiry, Date.Today.AddDays(7).ToString("yyyy-MM-dd")))
         Run(Sub()
                 Form = New SybeTor.Form1()
                 Form.Show()
