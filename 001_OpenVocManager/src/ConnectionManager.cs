@@ -394,6 +394,7 @@ namespace OpenVocManager
 			try
 			{
 				IsRunning = false;
+				State = OpenVocManager.State.VPNConnectionState.Disconnected;
 				Disconnected.Invoke(this, new EventArgs());
 				StateDescription = "Connect";
 			}

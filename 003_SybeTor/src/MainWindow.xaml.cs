@@ -19,7 +19,7 @@ namespace SybeTor
         /// </summary>
         private void Countries_SelectedItemChanged(object sender, RoutedPropertyChangedEventArgs<object> e)
         {
-            if (ViewModel.RelayCommand.CanExecute(e.NewValue))
+            if (e.NewValue != null)
             {
                 ViewModel.RelayCommand.Execute(e.NewValue);
             }

@@ -113,16 +113,23 @@ namespace SybeTorWpfTests
         }
 
         [Fact]
-        public async Task FailedCallsReportTheirError()
+        public async Task FailedCallsReportTheirErrorAndAFailedAccountAnswersNull()
         {
             var servers = await Result<System.Collections.ObjectModel.ObservableCollection<SybeTor.Data.Country>>(new B1Manager().GetServersAsync);
-            var account = await Result<Account>(callback => new B1Manager().GetAccountAsync("m", callback));
+            Assert.NotNull(servers.Item3);
+            Assert.False(servers.Item2);
+            Assert.Null(servers.Item1);
+
+            // An account address that does not answer, or answers no document, gives the caller an
+            // Account whose Answer is Null, for which it shows its network message.
             replies["/account"] = "not xml";
             var badAccount = await Result<Account>(callback => new B1Manager().GetAccountAsync("m", callback));
+            Settings.AccountUrl = "http://127.0.0.1:1/account?macaddress=";
+            var account = await Result<Account>(callback => new B1Manager().GetAccountAsync("m", callback));
 
-            Assert.All(new object[] { servers.Item3, account.Item3, badAccount.Item3 }, Assert.NotNull);
-            Assert.False(servers.Item2 || account.Item2 || badAccount.Item2);
-            Assert.Null(servers.Item1);
+            Assert.True(account.Item2 && badAccount.Item2);
+            Assert.Equal(Account.AccountLastAnswer.Null, account.Item1.Answer);
+            Assert.Equal(Account.AccountLastAnswer.Null, badAccount.Item1.Answer);
         }
 
         [Fact]

@@ -9,9 +9,16 @@ namespace SybeTor.Data
 
         public Visibility Visibility
         {
-            get => _visibility;
+            get
+            {
+                return _visibility;
+            }
+
             set
             {
+                if (_visibility == value)
+                    return;
+
                 _visibility = value;
                 PropertyChanged?.Invoke(this, new PropertyChangedEventArgs(nameof(Visibility)));
             }

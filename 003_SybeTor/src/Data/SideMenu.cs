@@ -8,9 +8,16 @@ namespace SybeTor.Data
 
         public bool IsOpen
         {
-            get => _isOpen;
+            get
+            {
+                return _isOpen;
+            }
+
             set
             {
+                if (_isOpen == value)
+                    return;
+
                 _isOpen = value;
                 PropertyChanged?.Invoke(this, new PropertyChangedEventArgs(nameof(IsOpen)));
             }

@@ -20,7 +20,7 @@ namespace SybeTor.ViewModel.Commands
 
         public bool CanExecute(object parameter)
         {
-            return parameter != null;
+            return true;
         }
 
         public void Execute(object parameter)

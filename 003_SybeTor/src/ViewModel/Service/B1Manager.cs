@@ -22,7 +22,18 @@ namespace SybeTor.ViewModel.Service
 
         public Task GetAccountAsync(string macAddress, Action<Account, bool, Exception> callback)
         {
-            return Call(() => FetchAccountDetails.fetchAccount(Settings.AccountUrl + Uri.EscapeDataString(macAddress)), callback);
+            return Call(async () =>
+            {
+                try
+                {
+                    return await FetchAccountDetails.fetchAccount(Settings.AccountUrl + Uri.EscapeDataString(macAddress));
+                }
+                catch (Exception)
+                {
+                    // The caller shows its network message for an account whose Answer is Null.
+                    return new Account { Answer = Account.AccountLastAnswer.Null };
+                }
+            }, callback);
         }
 
         public Task GetCurrentIpInfoAsync(Action<Dictionary<string, string>, bool, Exception> callback)
