@@ -136,9 +136,12 @@ namespace SybeTorWpfTests
         public async Task UpdateCheckRaisesTheLatestVersion()
         {
             replies["/version"] = "2.0.0.0";
-            var update = new NotifyTaskCompletion<string>(new B1Manager().CheckAppUpdateAsync());
+            // The check starts once the handler is attached, so that a fast reply is not missed.
+            var check = new TaskCompletionSource<Task<string>>();
+            var update = new NotifyTaskCompletion<string>(check.Task.Unwrap());
             var raised = new TaskCompletionSource<string>();
             update.PropertyChanged += (s, e) => raised.TrySetResult(e.PropertyName);
+            check.SetResult(new B1Manager().CheckAppUpdateAsync());
 
             Assert.Equal("IsSuccessfullyCompleted", await raised.Task);
             Assert.Equal("2.0.0.0", update.Result);
