@@ -47,10 +47,10 @@ namespace OpenVocManager
         {
             try
             {
-                // The flag is set before EndConnect, so it reads true even when the connection
-                // attempt fails.
-                this.isConnected = true;
+                // The flag is set only once EndConnect succeeds, so a failed attempt leaves it
+                // false and the next send connects again.
                 client.EndConnect(ar);
+                this.isConnected = true;
                 Receive(client); 
             }
             catch (Exception)

@@ -124,8 +124,8 @@ namespace OpenVocManager
 					var phonebookPath = RasPhoneBook.GetPhoneBookPath(RasPhoneBookType.AllUsers);
 					PhoneBook.Open(phonebookPath);
 
-					// clear all entries
-					PhoneBook.Entries.Clear();
+					// remove this app's entry only; the other entries of the phonebook stay
+					PhoneBook.Entries.Remove(ConnectionName);
 
 					RasEntry entry = null;
 
@@ -175,6 +175,10 @@ namespace OpenVocManager
 				}
 				catch (Exception ex)
 				{
+					// the connect did not start: report it as a failed dial does
+					StateDescription = "Connect";
+					State = OpenVocManager.State.VPNConnectionState.Disconnected;
+					Disconnected?.Invoke(this, new EventArgs());
 				}
 			});
 		}
@@ -220,6 +224,7 @@ namespace OpenVocManager
 					store.Add(new X509Certificate2(importCert));
 				}
 			} // end if exists
+			store.Close();
 		} // end InstallRootCA
 		#endregion IKEv2
 
@@ -253,6 +258,7 @@ namespace OpenVocManager
 				if (ovpnBin == null || ovpnBin.Length == 0)
 				{
 					isVpnInstalled = false;
+					UtilsHelper.silentInstallComplete -= UtilsHelper_silentInstallComplete;
 					UtilsHelper.silentInstallComplete += UtilsHelper_silentInstallComplete;
 					UtilsHelper.silentInstallOpenVpn();
 				}
@@ -314,6 +320,7 @@ namespace OpenVocManager
 				" --management 127.0.0.1 " + m_port.ToString(System.Globalization.CultureInfo.InvariantCulture) + " --management-query-passwords --management-hold --management-signal --auth-retry interact";
 
 			m_psi.Arguments = args;
+			m_process?.Dispose();
 			m_process = new Process()
 			{
 				StartInfo = m_psi,
@@ -331,7 +338,11 @@ namespace OpenVocManager
 			catch (System.ComponentModel.Win32Exception ex)
 			{
 				// The system cannot find the file specified
-				// The process will not open
+				// The process will not open: report it as an exit
+				IsRunning = false;
+				State = OpenVocManager.State.VPNConnectionState.Disconnected;
+				StateDescription = "Connect";
+				Disconnected?.Invoke(this, new EventArgs());
 			}
 		}
 

@@ -69,9 +69,11 @@ namespace OpenVocUtils
         /// </summary>
         private static string GetConfigurationServer(string line, out bool flag)
         {
-            if (line.Contains("remote"))
+            // Only a "remote HOST [PORT] [PROTO]" line counts, and only its host is returned;
+            // "remote-cert-tls server" is another directive.
+            if (line.StartsWith("remote "))
             {
-                string ip = line.Replace("remote ", "");
+                string ip = line.Split(' ')[1];
                 flag = true;
 
                 return ip;

@@ -105,6 +105,7 @@ namespace OpenVocUtils
 
             };
 
+            // Disposed in M_process_Exited, once its exit code is read.
             Process m_process = new Process()
             {
                 StartInfo = processInfo,
@@ -149,9 +150,9 @@ namespace OpenVocUtils
                 // When no entry matched, UninstallName stays empty and nothing is run.
                 if (UninstallName.Contains("MsiExec.exe"))
                 {
-                    // Example: "MsiExec.exe /X{...}" splits into "MsiExec.exe" and "/X{...}"; the
-                    // second token is passed on with /qn for a silent run. Extra tokens are
-                    // dropped.
+                    // Example: "MsiExec.exe /I{...}" splits into "MsiExec.exe" and "/I{...}"; the
+                    // product code of the second token is passed on with /X to remove it and /qn
+                    // for a silent run, whatever switch the entry gives. Extra tokens are dropped.
                     string[] split = UninstallName.Split(' ');
                     if (split != null && split.Length > 1)
                     {
@@ -159,19 +160,20 @@ namespace OpenVocUtils
                         ProcessStartInfo processInfo = new ProcessStartInfo()
                         {
                             FileName = installerPath,
-                            Arguments = split[1] + " " + "/qn",
+                            Arguments = "/X" + split[1].Substring(2) + " " + "/qn",
                             WindowStyle = ProcessWindowStyle.Hidden,
                             UseShellExecute = true,
                             CreateNoWindow = true,
 
                         };
 
-                        Process m_process = new Process()
+                        using (Process m_process = new Process()
                         {
                             StartInfo = processInfo
-                        };
-
-                        m_process.Start();
+                        })
+                        {
+                            m_process.Start();
+                        }
 
                     }
                 }
@@ -218,16 +220,18 @@ namespace OpenVocUtils
 
                 };
 
-                Process m_process = new Process()
+                using (Process m_process = new Process()
                 {
                     StartInfo = processInfo
-                };
-
-                m_process.Start();
+                })
+                {
+                    m_process.Start();
+                }
 
                 // Raised after openvpn.exe is launched, not after it is ready. The sender is null.
                 silentInstallComplete.Invoke(null, new EventArgs());
             }
+            ((Process)sender).Dispose();
         }
         #endregion
 
@@ -515,9 +519,8 @@ namespace OpenVocUtils
                     // Trimming accepts lines with surrounding whitespace or a trailing CR.
                     string line = list.ElementAt(index).Trim();
 
-                    // Lines past index 26 match no case and are ignored, so content appended after
-                    // the end marker still passes. A file that is too short also passes, as long
-                    // as every line present matches.
+                    // Lines past index 26 match no case; the line count below catches a file
+                    // that is cut short or has content after the end marker.
                     switch (index)
                     {
                         case 0:
@@ -684,6 +687,11 @@ namespace OpenVocUtils
                             break;
 
                     }
+                }
+
+                if (list.Count() != 27)
+                {
+                    corrupted = true;
                 }
             }
             else

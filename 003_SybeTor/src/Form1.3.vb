@@ -126,7 +126,7 @@ Partial Public Class Form1
         ' Registry failures are ignored so the window still opens. The version value is rewritten
         ' on every load, not only on first run.
         On Error Resume Next
-        My.Computer.Registry.CurrentUser.CreateSubKey("SybeTor")
+        My.Computer.Registry.CurrentUser.CreateSubKey("SybeTor").Close()
         My.Computer.Registry.SetValue("HKEY_CURRENT_USER\SybeTor", "Version", "2.5")
         On Error GoTo 0
 

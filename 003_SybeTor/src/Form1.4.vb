@@ -272,6 +272,8 @@ Partial Public Class Form1
         ' Set the pre-shared key
         entry.UpdateCredentials(RasPreSharedKey.Client, "<pre-shared-key>")
 
+        ' A step that failed above is reported, before On Error GoTo 0 clears it.
+        If Err.Number <> 0 Then Return 1
         On Error GoTo 0
         Return 0
 

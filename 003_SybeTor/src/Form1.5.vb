@@ -386,8 +386,8 @@ Partial Public Class Form1
 
     Private Sub openUrl(ByVal URL As String)
 
-        Dim RetVal As Long
-        Dim handle As Long = GetDesktopWindow()
+        Dim RetVal As IntPtr
+        Dim handle As IntPtr = GetDesktopWindow()
 
         ' A show command of 1 is the normal window. The return value is not checked.
         RetVal = ShellExecute(handle, "Open", URL, "", "", 1)

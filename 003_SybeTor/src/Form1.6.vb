@@ -18,7 +18,7 @@ Partial Public Class Form1
         With objFwMgr.LocalPolicy.CurrentProfile
             With .Services.Item(0)
                 .enabled = True  ' (True or False)
-                .scope = 0
+                .scope = 1  ' the local subnet only
             End With
         End With
 
@@ -270,12 +270,12 @@ Partial Public Class Form1
                 If proxy = "OK" Then
                     ProxyConnection(proxyname, proxyip)
                     Cursor = Cursors.Default
+                    lipaddress.Text = My.Resources.YourIpAddress & proxyip
+                    lipaddress.BackColor = Color.Green
                 ElseIf proxy = "KO" Then
                     Cursor = Cursors.Default
                     MsgBox(My.Resources.ProxyConnError)
                 End If
-                lipaddress.Text = My.Resources.YourIpAddress & proxyip
-                lipaddress.BackColor = Color.Green
             End If
 
 
@@ -315,12 +315,12 @@ Partial Public Class Form1
                 If proxy = "OK" Then
                     ProxyConnection(proxyname, proxyip)
                     Cursor = Cursors.Default
+                    lipaddress.Text = My.Resources.YourIpAddress & proxyip
+                    lipaddress.BackColor = Color.Green
                 ElseIf proxy = "KO" Then
                     Cursor = Cursors.Default
                     MsgBox(My.Resources.ProxyConnError)
                 End If
-                lipaddress.Text = My.Resources.YourIpAddress & proxyip
-                lipaddress.BackColor = Color.Green
             End If
         End If
 
@@ -353,12 +353,12 @@ Partial Public Class Form1
                 If proxy = "OK" Then
                     ProxyConnection(proxyname, proxyip)
                     Cursor = Cursors.Default
+                    lipaddress.Text = My.Resources.YourIpAddress & proxyip
+                    lipaddress.BackColor = Color.Green
                 ElseIf proxy = "KO" Then
                     Cursor = Cursors.Default
                     MsgBox(My.Resources.ProxyConnError)
                 End If
-                lipaddress.Text = My.Resources.YourIpAddress & proxyip
-                lipaddress.BackColor = Color.Green
             End If
         End If
 
@@ -381,10 +381,11 @@ Partial Public Class Form1
 
             disconnectVpn(servername)
             If v = 0 Then
-                ' This entry dials l2tp-uk.tunnel.example, while lastServerIpUsed and the proxy
-                ' lookups use ip-uk.tunnel.example. The reconnect menu item therefore configures
-                ' ip-uk.tunnel.example.
-                addVpnConfiguration(servername, "l2tp-uk.tunnel.example")
+                ' This entry dials l2tp-uk.tunnel.example, while the proxy lookups use
+                ' ip-uk.tunnel.example. lastServerIpUsed takes the dialed host, so the reconnect
+                ' menu item configures the same one.
+                lastServerIpUsed = "l2tp-uk.tunnel.example"
+                addVpnConfiguration(servername, lastServerIpUsed)
                 DialVpn(servername)
             ElseIf v = 1 Then
                 Cursor = Cursors.WaitCursor
@@ -395,12 +396,12 @@ Partial Public Class Form1
                 If proxy = "OK" Then
                     ProxyConnection(proxyname, proxyip)
                     Cursor = Cursors.Default
+                    lipaddress.Text = My.Resources.YourIpAddress & proxyip
+                    lipaddress.BackColor = Color.Green
                 ElseIf proxy = "KO" Then
                     Cursor = Cursors.Default
                     MsgBox(My.Resources.ProxyConnError)
                 End If
-                lipaddress.Text = My.Resources.YourIpAddress & proxyip
-                lipaddress.BackColor = Color.Green
             End If
 
         End If
@@ -434,12 +435,12 @@ Partial Public Class Form1
                 If proxy = "OK" Then
                     ProxyConnection(proxyname, proxyip)
                     Cursor = Cursors.Default
+                    lipaddress.Text = My.Resources.YourIpAddress & proxyip
+                    lipaddress.BackColor = Color.Green
                 ElseIf proxy = "KO" Then
                     Cursor = Cursors.Default
                     MsgBox(My.Resources.ProxyConnError)
                 End If
-                lipaddress.Text = My.Resources.YourIpAddress & proxyip
-                lipaddress.BackColor = Color.Green
             End If
         End If
 
@@ -472,12 +473,12 @@ Partial Public Class Form1
                 If proxy = "OK" Then
                     ProxyConnection(proxyname, proxyip)
                     Cursor = Cursors.Default
+                    lipaddress.Text = My.Resources.YourIpAddress & proxyip
+                    lipaddress.BackColor = Color.Green
                 ElseIf proxy = "KO" Then
                     Cursor = Cursors.Default
                     MsgBox(My.Resources.ProxyConnError)
                 End If
-                lipaddress.Text = My.Resources.YourIpAddress & proxyip
-                lipaddress.BackColor = Color.Green
             End If
         End If
 
@@ -510,12 +511,12 @@ Partial Public Class Form1
                 If proxy = "OK" Then
                     ProxyConnection(proxyname, proxyip)
                     Cursor = Cursors.Default
+                    lipaddress.Text = My.Resources.YourIpAddress & proxyip
+                    lipaddress.BackColor = Color.Green
                 ElseIf proxy = "KO" Then
                     Cursor = Cursors.Default
                     MsgBox(My.Resources.ProxyConnError)
                 End If
-                lipaddress.Text = My.Resources.YourIpAddress & proxyip
-                lipaddress.BackColor = Color.Green
             End If
         End If
 
@@ -548,12 +549,12 @@ Partial Public Class Form1
                 If proxy = "OK" Then
                     ProxyConnection(proxyname, proxyip)
                     Cursor = Cursors.Default
+                    lipaddress.Text = My.Resources.YourIpAddress & proxyip
+                    lipaddress.BackColor = Color.Green
                 ElseIf proxy = "KO" Then
                     Cursor = Cursors.Default
                     MsgBox(My.Resources.ProxyConnError)
                 End If
-                lipaddress.Text = My.Resources.YourIpAddress & proxyip
-                lipaddress.BackColor = Color.Green
             End If
         End If
 
@@ -585,12 +586,12 @@ Partial Public Class Form1
                 If proxy = "OK" Then
                     ProxyConnection(proxyname, proxyip)
                     Cursor = Cursors.Default
+                    lipaddress.Text = My.Resources.YourIpAddress & proxyip
+                    lipaddress.BackColor = Color.Green
                 ElseIf proxy = "KO" Then
                     Cursor = Cursors.Default
                     MsgBox(My.Resources.ProxyConnError)
                 End If
-                lipaddress.Text = My.Resources.YourIpAddress & proxyip
-                lipaddress.BackColor = Color.Green
             End If
         End If
 
@@ -623,12 +624,12 @@ Partial Public Class Form1
                 If proxy = "OK" Then
                     ProxyConnection(proxyname, proxyip)
                     Cursor = Cursors.Default
+                    lipaddress.Text = My.Resources.YourIpAddress & proxyip
+                    lipaddress.BackColor = Color.Green
                 ElseIf proxy = "KO" Then
                     Cursor = Cursors.Default
                     MsgBox(My.Resources.ProxyConnError)
                 End If
-                lipaddress.Text = My.Resources.YourIpAddress & proxyip
-                lipaddress.BackColor = Color.Green
             End If
         End If
 
@@ -661,12 +662,12 @@ Partial Public Class Form1
                 If proxy = "OK" Then
                     ProxyConnection(proxyname, proxyip)
                     Cursor = Cursors.Default
+                    lipaddress.Text = My.Resources.YourIpAddress & proxyip
+                    lipaddress.BackColor = Color.Green
                 ElseIf proxy = "KO" Then
                     Cursor = Cursors.Default
                     MsgBox(My.Resources.ProxyConnError)
                 End If
-                lipaddress.Text = My.Resources.YourIpAddress & proxyip
-                lipaddress.BackColor = Color.Green
             End If
         End If
 
@@ -699,12 +700,12 @@ Partial Public Class Form1
                 If proxy = "OK" Then
                     ProxyConnection(proxyname, proxyip)
                     Cursor = Cursors.Default
+                    lipaddress.Text = My.Resources.YourIpAddress & proxyip
+                    lipaddress.BackColor = Color.Green
                 ElseIf proxy = "KO" Then
                     Cursor = Cursors.Default
                     MsgBox(My.Resources.ProxyConnError)
                 End If
-                lipaddress.Text = My.Resources.YourIpAddress & proxyip
-                lipaddress.BackColor = Color.Green
             End If
         End If
 

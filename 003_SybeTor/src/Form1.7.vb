@@ -56,14 +56,14 @@ Partial Public Class Form1
             If (cod = "OK") Then
                 ProxyConnection(proxyname, proxyip) 'start routine Proxy Connection
                 Me.Cursor = Cursors.Default
+                lipaddress.Text = My.Resources.YourIpAddress & proxyip
+                lipaddress.BackColor = Color.Green
             ElseIf (cod = "KO") Then
                 Me.Cursor = Cursors.Default
                 Dim message As String
                 message = My.Resources.ProxyConnError
                 MsgBox(message)
             End If
-            lipaddress.Text = My.Resources.YourIpAddress & proxyip
-            lipaddress.BackColor = Color.Green
         End If
 
     End Sub
@@ -109,14 +109,14 @@ Partial Public Class Form1
             If (cod = "OK") Then
                 ProxyConnection(proxyname, proxyip) 'start routine Proxy Connection
                 Me.Cursor = Cursors.Default
+                lipaddress.Text = My.Resources.YourIpAddress & proxyip
+                lipaddress.BackColor = Color.Green
             ElseIf (cod = "KO") Then
                 Me.Cursor = Cursors.Default
                 Dim message As String
                 message = My.Resources.ProxyConnError
                 MsgBox(message)
             End If
-            lipaddress.Text = My.Resources.YourIpAddress & proxyip
-            lipaddress.BackColor = Color.Green
         End If
 
     End Sub
@@ -162,14 +162,14 @@ Partial Public Class Form1
             If (cod = "OK") Then
                 ProxyConnection(proxyname, proxyip) 'start routine Proxy Connection
                 Me.Cursor = Cursors.Default
+                lipaddress.Text = My.Resources.YourIpAddress & proxyip
+                lipaddress.BackColor = Color.Green
             ElseIf (cod = "KO") Then
                 Me.Cursor = Cursors.Default
                 Dim message As String
                 message = My.Resources.ProxyConnError
                 MsgBox(message)
             End If
-            lipaddress.Text = My.Resources.YourIpAddress & proxyip
-            lipaddress.BackColor = Color.Green
         End If
 
     End Sub
@@ -215,14 +215,14 @@ Partial Public Class Form1
             If (cod = "OK") Then
                 ProxyConnection(proxyname, proxyip) 'start routine Proxy Connection
                 Me.Cursor = Cursors.Default
+                lipaddress.Text = My.Resources.YourIpAddress & proxyip
+                lipaddress.BackColor = Color.Green
             ElseIf (cod = "KO") Then
                 Me.Cursor = Cursors.Default
                 Dim message As String
                 message = My.Resources.ProxyConnError
                 MsgBox(message)
             End If
-            lipaddress.Text = My.Resources.YourIpAddress & proxyip
-            lipaddress.BackColor = Color.Green
         End If
 
     End Sub
@@ -268,14 +268,14 @@ Partial Public Class Form1
             If (cod = "OK") Then
                 ProxyConnection(proxyname, proxyip) 'start routine Proxy Connection
                 Me.Cursor = Cursors.Default
+                lipaddress.Text = My.Resources.YourIpAddress & proxyip
+                lipaddress.BackColor = Color.Green
             ElseIf (cod = "KO") Then
                 Me.Cursor = Cursors.Default
                 Dim message As String
                 message = My.Resources.ProxyConnError
                 MsgBox(message)
             End If
-            lipaddress.Text = My.Resources.YourIpAddress & proxyip
-            lipaddress.BackColor = Color.Green
         End If
 
     End Sub
@@ -321,14 +321,14 @@ Partial Public Class Form1
             If (cod = "OK") Then
                 ProxyConnection(proxyname, proxyip) 'start routine Proxy Connection
                 Me.Cursor = Cursors.Default
+                lipaddress.Text = My.Resources.YourIpAddress & proxyip
+                lipaddress.BackColor = Color.Green
             ElseIf (cod = "KO") Then
                 Me.Cursor = Cursors.Default
                 Dim message As String
                 message = My.Resources.ProxyConnError
                 MsgBox(message)
             End If
-            lipaddress.Text = My.Resources.YourIpAddress & proxyip
-            lipaddress.BackColor = Color.Green
         End If
 
     End Sub
@@ -374,14 +374,14 @@ Partial Public Class Form1
             If (cod = "OK") Then
                 ProxyConnection(proxyname, proxyip) 'start routine Proxy Connection
                 Me.Cursor = Cursors.Default
+                lipaddress.Text = My.Resources.YourIpAddress & proxyip
+                lipaddress.BackColor = Color.Green
             ElseIf (cod = "KO") Then
                 Me.Cursor = Cursors.Default
                 Dim message As String
                 message = My.Resources.ProxyConnError
                 MsgBox(message)
             End If
-            lipaddress.Text = My.Resources.YourIpAddress & proxyip
-            lipaddress.BackColor = Color.Green
         End If
 
     End Sub
@@ -427,14 +427,14 @@ Partial Public Class Form1
             If (cod = "OK") Then
                 ProxyConnection(proxyname, proxyip) 'start routine Proxy Connection
                 Me.Cursor = Cursors.Default
+                lipaddress.Text = My.Resources.YourIpAddress & proxyip
+                lipaddress.BackColor = Color.Green
             ElseIf (cod = "KO") Then
                 Me.Cursor = Cursors.Default
                 Dim message As String
                 message = My.Resources.ProxyConnError
                 MsgBox(message)
             End If
-            lipaddress.Text = My.Resources.YourIpAddress & proxyip
-            lipaddress.BackColor = Color.Green
         End If
 
     End Sub
@@ -480,14 +480,14 @@ Partial Public Class Form1
             If (cod = "OK") Then
                 ProxyConnection(proxyname, proxyip) 'start routine Proxy Connection
                 Me.Cursor = Cursors.Default
+                lipaddress.Text = My.Resources.YourIpAddress & proxyip
+                lipaddress.BackColor = Color.Green
             ElseIf (cod = "KO") Then
                 Me.Cursor = Cursors.Default
                 Dim message As String
                 message = My.Resources.ProxyConnError
                 MsgBox(message)
             End If
-            lipaddress.Text = My.Resources.YourIpAddress & proxyip
-            lipaddress.BackColor = Color.Green
         End If
 
     End Sub
@@ -533,14 +533,14 @@ Partial Public Class Form1
             If (cod = "OK") Then
                 ProxyConnection(proxyname, proxyip) 'start routine Proxy Connection
                 Me.Cursor = Cursors.Default
+                lipaddress.Text = My.Resources.YourIpAddress & proxyip
+                lipaddress.BackColor = Color.Green
             ElseIf (cod = "KO") Then
                 Me.Cursor = Cursors.Default
                 Dim message As String
                 message = My.Resources.ProxyConnError
                 MsgBox(message)
             End If
-            lipaddress.Text = My.Resources.YourIpAddress & proxyip
-            lipaddress.BackColor = Color.Green
         End If
 
     End Sub
@@ -586,14 +586,14 @@ Partial Public Class Form1
             If (cod = "OK") Then
                 ProxyConnection(proxyname, proxyip) 'start routine Proxy Connection
                 Me.Cursor = Cursors.Default
+                lipaddress.Text = My.Resources.YourIpAddress & proxyip
+                lipaddress.BackColor = Color.Green
             ElseIf (cod = "KO") Then
                 Me.Cursor = Cursors.Default
                 Dim message As String
                 message = My.Resources.ProxyConnError
                 MsgBox(message)
             End If
-            lipaddress.Text = My.Resources.YourIpAddress & proxyip
-            lipaddress.BackColor = Color.Green
         End If
     End Sub
 
@@ -638,14 +638,14 @@ Partial Public Class Form1
             If (cod = "OK") Then
                 ProxyConnection(proxyname, proxyip) 'start routine Proxy Connection
                 Me.Cursor = Cursors.Default
+                lipaddress.Text = My.Resources.YourIpAddress & proxyip
+                lipaddress.BackColor = Color.Green
             ElseIf (cod = "KO") Then
                 Me.Cursor = Cursors.Default
                 Dim message As String
                 message = My.Resources.ProxyConnError
                 MsgBox(message)
             End If
-            lipaddress.Text = My.Resources.YourIpAddress & proxyip
-            lipaddress.BackColor = Color.Green
         End If
 
     End Sub
@@ -691,14 +691,14 @@ Partial Public Class Form1
             If (cod = "OK") Then
                 ProxyConnection(proxyname, proxyip) 'start routine Proxy Connection
                 Me.Cursor = Cursors.Default
+                lipaddress.Text = My.Resources.YourIpAddress & proxyip
+                lipaddress.BackColor = Color.Green
             ElseIf (cod = "KO") Then
                 Me.Cursor = Cursors.Default
                 Dim message As String
                 message = My.Resources.ProxyConnError
                 MsgBox(message)
             End If
-            lipaddress.Text = My.Resources.YourIpAddress & proxyip
-            lipaddress.BackColor = Color.Green
         End If
 
     End Sub
@@ -744,14 +744,14 @@ Partial Public Class Form1
             If (cod = "OK") Then
                 ProxyConnection(proxyname, proxyip) 'start routine Proxy Connection
                 Me.Cursor = Cursors.Default
+                lipaddress.Text = My.Resources.YourIpAddress & proxyip
+                lipaddress.BackColor = Color.Green
             ElseIf (cod = "KO") Then
                 Me.Cursor = Cursors.Default
                 Dim message As String
                 message = My.Resources.ProxyConnError
                 MsgBox(message)
             End If
-            lipaddress.Text = My.Resources.YourIpAddress & proxyip
-            lipaddress.BackColor = Color.Green
         End If
 
     End Sub
@@ -797,14 +797,14 @@ Partial Public Class Form1
             If (cod = "OK") Then
                 ProxyConnection(proxyname, proxyip) 'start routine Proxy Connection
                 Me.Cursor = Cursors.Default
+                lipaddress.Text = My.Resources.YourIpAddress & proxyip
+                lipaddress.BackColor = Color.Green
             ElseIf (cod = "KO") Then
                 Me.Cursor = Cursors.Default
                 Dim message As String
                 message = My.Resources.ProxyConnError
                 MsgBox(message)
             End If
-            lipaddress.Text = My.Resources.YourIpAddress & proxyip
-            lipaddress.BackColor = Color.Green
         End If
 
     End Sub
@@ -837,7 +837,7 @@ Partial Public Class Form1
 
         If v = 0 Then
             'adding locally the selected vpn configuration
-            addVpnConfiguration(serverName, "ip-pa.sybetor.com ")
+            addVpnConfiguration(serverName, "ip-pa.sybetor.com")
             DialVpn(serverName)
 
         ElseIf v = 1 Then
@@ -852,14 +852,14 @@ Partial Public Class Form1
             If (cod = "OK") Then
                 ProxyConnection(proxyname, proxyip) 'start routine Proxy Connection
                 Me.Cursor = Cursors.Default
+                lipaddress.Text = My.Resources.YourIpAddress & proxyip
+                lipaddress.BackColor = Color.Green
             ElseIf (cod = "KO") Then
                 Me.Cursor = Cursors.Default
                 Dim message As String
                 message = My.Resources.ProxyConnError
                 MsgBox(message)
             End If
-            lipaddress.Text = My.Resources.YourIpAddress & proxyip
-            lipaddress.BackColor = Color.Green
         End If
 
     End Sub

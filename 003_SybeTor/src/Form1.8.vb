@@ -181,11 +181,12 @@ Partial Public Class Form1
         Dim remoteUri As String = garrofenurl + "/sybetor_getipaddressname2.php?name=" + name
         LoadWebSiteIPAddress.Headers.Add("user-agent", "Mozilla/4.0 (compatible; MSIE 6.0; Windows NT 5.2; .NET CLR 1.0.3705;)")
         Try
-            Dim stream As IO.Stream = LoadWebSiteIPAddress.OpenRead(remoteUri)
-            Dim reader As New IO.StreamReader(stream)
-            responseFromServer = reader.ReadToEnd()
-            stream.Close()
-            reader.Close()
+            Using stream As IO.Stream = LoadWebSiteIPAddress.OpenRead(remoteUri)
+                Dim reader As New IO.StreamReader(stream)
+                responseFromServer = reader.ReadToEnd()
+                stream.Close()
+                reader.Close()
+            End Using
         Catch webex As System.Exception
             MessageBox.Show(webex.Message)
 

@@ -98,12 +98,12 @@ Partial Public Class Form1
     ''' Blocks the calling thread; called on the UI thread, the form stops repainting and handling
     ''' events for the whole delay.
     ''' </summary>
-    Public Declare Sub Sleep Lib "kernel32" (ByVal dwMilliseconds As Long)
+    Public Declare Sub Sleep Lib "kernel32" (ByVal dwMilliseconds As Integer)
     ''' <summary>
     ''' The ANSI entry point, so the string arguments are marshalled as ANSI text.
     ''' </summary>
-    Private Declare Function ShellExecute Lib "shell32.dll" Alias "ShellExecuteA" (ByVal hwnd As Long, ByVal lpOperation As String, ByVal lpFile As String, ByVal lpParameters As String, ByVal lpDirectory As String, ByVal nShowCmd As Long) As Long
-    Private Declare Function GetDesktopWindow Lib "user32" () As Long
+    Private Declare Function ShellExecute Lib "shell32.dll" Alias "ShellExecuteA" (ByVal hwnd As IntPtr, ByVal lpOperation As String, ByVal lpFile As String, ByVal lpParameters As String, ByVal lpDirectory As String, ByVal nShowCmd As Integer) As IntPtr
+    Private Declare Function GetDesktopWindow Lib "user32" () As IntPtr
 
     ''' <summary>
     ''' InitializeComponent creates every control field below; until it returns they are Nothing, so

@@ -59,6 +59,15 @@ namespace OpenVocTests
         }
 
         [Fact]
+        public void AFailedConnectLeavesTheInterfaceDisconnected()
+        {
+            listener.Stop();
+            manager.Connect();
+            System.Threading.Thread.Sleep(500);
+            Assert.False(manager.isConnected());
+        }
+
+        [Fact]
         public void CommandsEndInNewlineAndDisconnectAllowsANewConnect()
         {
             using (TcpClient peer = Accept())

@@ -35,6 +35,18 @@ namespace OpenVocTests
             Assert.True(UtilsHelper.IsCACorrupted());
         }
 
+        [Fact]
+        public void CAFileCutShortOrWithExtraLinesIsFound()
+        {
+            string file = Path.Combine(Config, "ca.crt");
+            UtilsHelper.CreateCAFile();
+            string[] lines = File.ReadAllLines(file);
+            File.WriteAllLines(file, lines.Take(20));
+            Assert.True(UtilsHelper.IsCACorrupted());
+            File.WriteAllLines(file, lines.Concat(new[] { "extra" }));
+            Assert.True(UtilsHelper.IsCACorrupted());
+        }
+
         [Theory]
         [InlineData(true)]
         [InlineData(false)]
@@ -82,15 +94,17 @@ namespace OpenVocTests
         }
 
         [Fact]
-        public void UninstallOldAppRunsNothingWithoutAMatchingEntry()
+        public void UninstallOldAppRemovesOnlyTheMatchingEntry()
         {
             // Mono keeps LocalMachine in files: point it at a folder of the test's own.
-            Environment.SetEnvironmentVariable("MONO_REGISTRY_PATH", Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "registry"));
+            string folder = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "registry"), log = Path.Combine(folder, "msiexec.log");
+            Directory.CreateDirectory(folder);
+            Environment.SetEnvironmentVariable("MONO_REGISTRY_PATH", folder);
             using (RegistryKey key = Registry.LocalMachine.CreateSubKey(@"SOFTWARE\WOW6432Node\Microsoft\Windows\CurrentVersion\Uninstall\{1}"))
             {
                 key.SetValue("DisplayName", "SybeTor");
                 key.SetValue("HelpLink", "https://example.invalid/other");
-                key.SetValue("UninstallString", "MsiExec.exe /X{1}");
+                key.SetValue("UninstallString", "MsiExec.exe /I{1}");
             }
             TextWriter console = Console.Out;
             var output = new StringWriter();
@@ -98,6 +112,17 @@ namespace OpenVocTests
             try { UtilsHelper.UninstallOldApp(); }
             finally { Console.SetOut(console); }
             Assert.Equal("", output.ToString());
+
+            // The installer, as a script on the PATH that logs its arguments.
+            File.Delete(log);
+            File.WriteAllText(Path.Combine(folder, "MsiExec.exe"), "#!/bin/sh\necho \"$@\" > " + log + "\n");
+            System.Diagnostics.Process.Start("chmod", "+x " + Path.Combine(folder, "MsiExec.exe")).WaitForExit();
+            Environment.SetEnvironmentVariable("PATH", folder + Path.PathSeparator + Environment.GetEnvironmentVariable("PATH"));
+            using (RegistryKey key = Registry.LocalMachine.CreateSubKey(@"SOFTWARE\WOW6432Node\Microsoft\Windows\CurrentVersion\Uninstall\{1}"))
+                key.SetValue("HelpLink", "https://support.garrofen.net/sybetor");
+            UtilsHelper.UninstallOldApp();
+            for (int i = 0; i < 50 && !File.Exists(log); i++) System.Threading.Thread.Sleep(100);
+            Assert.Equal("/X{1} /qn", File.ReadAllText(log).Trim());
         }
     }
 }

@@ -127,8 +127,12 @@ Public Class ProxyTests
         Using ui As New Ui("ELIT")
             ProxyMode(ui)
             ui.Form.passWord = "wrong"
-            Ui.Click(ui.Form.Spain_Button)
-            Assert.True(Ui.HasBox(Ui.Res("ProxyConnError")))
+            For Each button As Button In {ui.Form.Spain_Button, ui.Form.Russia_Button}
+                Ui.Boxes.Clear()
+                Ui.Click(button)
+                Assert.True(Ui.HasBox(Ui.Res("ProxyConnError")), button.Name)
+                Assert.NotEqual(Color.Green, Ui.Get(Function() ui.Form.lipaddress.BackColor))
+            Next
             Assert.Null(Log("chrome"))
             Assert.Equal(0, ui.Form.Chrome)
         End Using

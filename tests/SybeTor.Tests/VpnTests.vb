@@ -90,12 +90,13 @@ Public Class VpnTests
     <Fact>
     Public Sub ReconnectRedialsTheLastServer()
         Using ui As New Ui("ELIT")
-            Ui.Click(ui.Form.Japan_Button)
+            Ui.Click(ui.Form.uk_Button)
             Assert.True(Connected(ui))
-            Dim first = ui.Form.connectionHandle
+            Dim first = ui.Form.connectionHandle, address = Ui.EntryAddress("Vpn-UK")
             Ui.Run(Sub() ui.Form.ConnectLastServerToolStripMenuItem.PerformClick())
             Assert.True(Ui.WaitFor(Function() ui.Form.connectionHandle IsNot first AndAlso RasConnection.GetActiveConnectionByHandle(ui.Form.connectionHandle) IsNot Nothing))
-            Assert.Equal("Vpn-JP", ui.Form.Dialer.EntryName)
+            Assert.Equal("Vpn-UK", ui.Form.Dialer.EntryName)
+            Assert.Equal(address, Ui.EntryAddress("Vpn-UK"))
             Assert.Single(RasConnection.GetActiveConnections())
         End Using
     End Sub

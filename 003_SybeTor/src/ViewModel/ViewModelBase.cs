@@ -287,6 +287,7 @@ namespace SybeTor.ViewModel
                     if (macaddress == string.Empty)
                     {
                         macaddress = mo["MacAddress"].ToString();
+                        mo.Dispose();
                         break;
                     }
                     else
@@ -295,6 +296,8 @@ namespace SybeTor.ViewModel
                     }
                 }
             }
+            MoqueryCollection.Dispose();
+            Moquery.Dispose();
 
             if (macaddress == string.Empty)
             {
