@@ -339,10 +339,7 @@ namespace OpenVocManager
 			{
 				// The system cannot find the file specified
 				// The process will not open: report it as an exit
-				IsRunning = false;
-				State = OpenVocManager.State.VPNConnectionState.Disconnected;
-				StateDescription = "Connect";
-				Disconnected?.Invoke(this, new EventArgs());
+				Exited_event(this, EventArgs.Empty);
 			}
 		}
 
