@@ -24,6 +24,6 @@ case "${1:-test}" in
         dotnet build SybeTor.slnx
         dotnet test SybeTor.slnx --no-build -m:1 ;;
     start)
-        dotnet build 003_SybeTor/src/App.vbproj
-        cd 003_SybeTor/src/bin/App/Debug/net48 && exec mono App.exe ;;
+        dotnet build SybeTor/src/App.vbproj
+        cd SybeTor/src/bin/App/Debug/net48 && exec mono App.exe ;;
 esac

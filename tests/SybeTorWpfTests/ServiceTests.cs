@@ -171,7 +171,7 @@ namespace SybeTorWpfTests
         [Fact]
         public void EveryNationOfTheMapIsGroupedAndTheReverse()
         {
-            string map = File.ReadAllText(Path.Combine(Path.GetDirectoryName(Here()), "../../003_SybeTor/src/UserControls/WorldMap.xaml"));
+            string map = File.ReadAllText(Path.Combine(Path.GetDirectoryName(Here()), "../../SybeTor/src/UserControls/WorldMap.xaml"));
             var paths = Regex.Matches(map, "<Path x:Name=\"(\\w+)\"").Cast<Match>().Select(m => m.Groups[1].Value).OrderBy(n => n);
             var nations = new CountryCollectionUtils<string, List<string>>().SelectMany(e => e.Value).Select(n => n.Replace(" ", "").Replace(",", "")).OrderBy(n => n);
             Assert.Equal(paths, nations);
