@@ -113,7 +113,7 @@ namespace OpenVocManager
 
         private string originalIp;
 
-        public string OgininalIP
+        public string OriginalIP
         {
             get => originalIp;
             set
@@ -121,7 +121,7 @@ namespace OpenVocManager
                 if (value != originalIp)
                 {
                     originalIp = value;
-                    OnPropertyChanged(nameof(OgininalIP));
+                    OnPropertyChanged(nameof(OriginalIP));
                 }
             }
         }
