@@ -64,7 +64,7 @@ namespace OpenVocManager
             {
                 // Create the state object.  
                 StateObject state = new StateObject();
-                client.BeginReceive(state.buffer, 0, 1024, 0,
+                client.BeginReceive(state.buffer, 0, StateObject.BufferSize, 0,
                     new AsyncCallback(ReceiveCallback), state);
             }
             catch (Exception)
@@ -97,7 +97,7 @@ namespace OpenVocManager
                     }
                     // The next read is queued after raising the lines, so they reach handlers in
                     // the order they came.
-                    client.BeginReceive(state.buffer, 0, 1024, 0,
+                    client.BeginReceive(state.buffer, 0, StateObject.BufferSize, 0,
                         new AsyncCallback(ReceiveCallback), state);
                 }
                 else
