@@ -126,7 +126,6 @@ namespace OpenVocUtils
         {
             try
             {
-                string KeyName = string.Empty;
                 string UninstallName = string.Empty;
                 // Only the 32-bit view of the uninstall list is searched. A missing key gives a
                 // null registry and throws, which the outer catch handles.
