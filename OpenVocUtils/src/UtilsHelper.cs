@@ -155,10 +155,9 @@ namespace OpenVocUtils
                     string[] split = UninstallName.Split(' ');
                     if (split != null && split.Length > 1)
                     {
-                        string installerPath = "MsiExec.exe";
                         ProcessStartInfo processInfo = new ProcessStartInfo()
                         {
-                            FileName = installerPath,
+                            FileName = "MsiExec.exe",
                             Arguments = "/X" + split[1].Substring(2) + " " + "/qn",
                             WindowStyle = ProcessWindowStyle.Hidden,
                             UseShellExecute = true,
