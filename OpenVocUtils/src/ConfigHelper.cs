@@ -94,16 +94,16 @@ namespace OpenVocUtils
             // rejected by the length check.
             if (line.Contains("route"))
             {
-                string[] onlyroute = line.Split(' ');
+                string[] tokens = line.Split(' ');
 
-                if (onlyroute.Length < 3)
+                if (tokens.Length < 3)
                 {
                     flag = false;
                     return null;
                 }
 
                 string ip = "";
-                foreach (string s in onlyroute)
+                foreach (string s in tokens)
                 {
                     if (s.StartsWith("route") || s.StartsWith("255"))
                     {
