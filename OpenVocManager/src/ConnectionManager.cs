@@ -225,7 +225,7 @@ namespace OpenVocManager
 				}
 			} // end if exists
 			store.Close();
-		} // end InstallRootCA
+		} // end InstallIKEv2RootCA
 		#endregion IKEv2
 
 		public bool IsRunning { get; set; } = false;
