@@ -107,20 +107,20 @@ namespace SybeTor.ViewModel.Service
                                                         // Countries are created lazily on their first
                                                         // matching server, so the output keeps first-seen
                                                         // order and holds no empty countries.
-                                                        Country __country = _countries.FirstOrDefault(x => x.Name == entry.Key);
+                                                        Country country = _countries.FirstOrDefault(x => x.Name == entry.Key);
 
-                                                        if (__country != null)
+                                                        if (country != null)
                                                         {
-                                                            __country.Servers.Add(server);
+                                                            country.Servers.Add(server);
                                                             // These breaks only leave the inner nation loop; if
                                                             // a nation appears under several keys the same
                                                             // server is added to each.
                                                             break;
                                                         }
 
-                                                        __country = new Country(entry.Key);
-                                                        __country.Servers.Add(server);
-                                                        _countries.Add(__country);
+                                                        country = new Country(entry.Key);
+                                                        country.Servers.Add(server);
+                                                        _countries.Add(country);
                                                         break;
                                                     }
 
