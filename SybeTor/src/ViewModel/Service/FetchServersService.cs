@@ -21,7 +21,7 @@ namespace SybeTor.ViewModel.Service
         /// </summary>
         public static async Task<ObservableCollection<Country>> FetchServers(String url) {
 
-            ObservableCollection<Country> _countries = new ObservableCollection<Country>();
+            ObservableCollection<Country> countries = new ObservableCollection<Country>();
             CountryCollectionUtils<string, List<string>> countryCollection = new CountryCollectionUtils<string, List<string>>();
 
             using (HttpClient client = new HttpClient()) {
@@ -107,7 +107,7 @@ namespace SybeTor.ViewModel.Service
                                                         // Countries are created lazily on their first
                                                         // matching server, so the output keeps first-seen
                                                         // order and holds no empty countries.
-                                                        Country country = _countries.FirstOrDefault(x => x.Name == entry.Key);
+                                                        Country country = countries.FirstOrDefault(x => x.Name == entry.Key);
 
                                                         if (country != null)
                                                         {
@@ -120,7 +120,7 @@ namespace SybeTor.ViewModel.Service
 
                                                         country = new Country(entry.Key);
                                                         country.Servers.Add(server);
-                                                        _countries.Add(country);
+                                                        countries.Add(country);
                                                         break;
                                                     }
 
@@ -143,7 +143,7 @@ namespace SybeTor.ViewModel.Service
                     }
                 });
 
-                return _countries;
+                return countries;
             }
         }
 
