@@ -66,8 +66,7 @@ namespace SybeTor.ViewModel.Service
                                             // Flag path comes from the name, e.g. "United Kingdom"
                                             // gives ".../flags/united_kingdom_flag.png"; a name
                                             // with no matching image still yields a path.
-                                            String iconPath = "pack://application:,,,/Resources/images/flags/" + server.Name.ToLower().Replace(" ", "_") + "_flag.png";
-                                            server.Icon = iconPath;
+                                            server.Icon = "pack://application:,,,/Resources/images/flags/" + server.Name.ToLower().Replace(" ", "_") + "_flag.png";
                                         }
                                         else if (element == Elements.IPAddress)
                                         {
