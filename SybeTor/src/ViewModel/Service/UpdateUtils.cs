@@ -15,8 +15,7 @@ namespace SybeTor.ViewModel.Service
                 {
                     // The whole response body is taken as the version string, unparsed and
                     // untrimmed.
-                    String response = await client.GetStringAsync(Settings.UpdateUrl).ConfigureAwait(false);
-                    version = response;
+                    version = await client.GetStringAsync(Settings.UpdateUrl).ConfigureAwait(false);
                 }
             });
 
