@@ -638,7 +638,7 @@ namespace SybeTor.ViewModel
 
         private void UpdateTask_PropertyChanged(object sender, PropertyChangedEventArgs e)
         {
-            if (e.PropertyName.ToString() == "IsSuccessfullyCompleted")
+            if (e.PropertyName == "IsSuccessfullyCompleted")
             {
                 string lastVersion = (sender as NotifyTaskCompletion<string>).Result;
                 string currVersion = System.Reflection.Assembly.GetExecutingAssembly().GetName().Version.ToString();
