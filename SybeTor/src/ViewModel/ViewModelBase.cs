@@ -105,7 +105,7 @@ namespace SybeTor.ViewModel
                 ConnectionManager.Disconnected += ConnectionManager_Disconnected;
             }
 
-            UpdateAccountCommand = new CommonRelayCommands((o) => UpdateAccount(o));
+            UpdateAccountCommand = new CommonRelayCommands((o) => UpdateApp(o));
             CancelDialogCommand = new CommonRelayCommands((o) => CancelDialog(o));
         }
 
@@ -116,7 +116,7 @@ namespace SybeTor.ViewModel
         /// Disconnect is awaited before shutdown so the tunnel is not left up after exit. Invoke
         /// puts Shutdown on the UI thread whatever thread the continuation resumed on.
         /// </summary>
-        public async void UpdateAccount(object obj)
+        public async void UpdateApp(object obj)
         {
             Process.Start("http://download.cnet.com/SybeTor/3000-2092_4-75685455.html?part=dl-&subj=dl&tag=buttone");
             
