@@ -347,7 +347,7 @@ namespace SybeTor.ViewModel
         /// Returns the first server whose IpList holds ip, or null when there is no match or
         /// Countries is null.
         /// </summary>
-        private Server GetCountryNameFromIP(string ip)
+        private Server FindServerByIp(string ip)
         {
             if (Countries == null)
                 return null;
