@@ -433,9 +433,9 @@ namespace SybeTor.ViewModel
             if (server == null) return null;
 
             int countIpList = server.IpList.Count;
-            Random rd = new Random();
-            int rd_num = rd.Next(0, countIpList);
-            return server.IpList.ElementAt(rd_num);
+            Random random = new Random();
+            int ipIndex = random.Next(0, countIpList);
+            return server.IpList.ElementAt(ipIndex);
 
         }
 
