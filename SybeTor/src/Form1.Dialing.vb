@@ -398,9 +398,9 @@ Partial Public Class Form1
 
         Try
 
-            ' All status work runs only when v is 0. The subscription label below is updated
-            ' either way.
-            If v = 0 Then
+            ' All status work runs only when connectionMode is 0. The subscription label below is
+            ' updated either way.
+            If connectionMode = 0 Then
 
                 If Dialer.IsBusy = True Then Me.Cursor = Cursors.WaitCursor
 
@@ -670,7 +670,7 @@ Partial Public Class Form1
 
         Me.Cursor = Cursors.WaitCursor
 
-        If v = 0 Then updateIpaddress()
+        If connectionMode = 0 Then updateIpaddress()
 
         Me.Cursor = Cursors.Default
 

@@ -253,10 +253,10 @@ Partial Public Class Form1
             disconnectVpn(servername)
             ' 0 adds and dials a Windows VPN entry, and 1 takes the proxy path. Any other value
             ' does nothing after the disconnect.
-            If v = 0 Then
+            If connectionMode = 0 Then
                 addVpnConfiguration(servername, "ip-us.tunnel.example")
                 DialVpn(servername)
-            ElseIf v = 1 Then
+            ElseIf connectionMode = 1 Then
                 ' The lookups and authentication below run on the UI thread, so the wait cursor
                 ' shows until they return. The cursor is reset only when AuthenticateProxy answers
                 ' "OK" or "KO".
@@ -302,11 +302,11 @@ Partial Public Class Form1
             MsgBox(My.Resources.AlreadyConnection)
         Else
             disconnectVpn(servername)
-            If v = 0 Then
+            If connectionMode = 0 Then
                 addVpnConfiguration(servername, "ip-ca.tunnel.example")
                 DialVpn(servername)
 
-            ElseIf v = 1 Then
+            ElseIf connectionMode = 1 Then
                 Cursor = Cursors.WaitCursor
                 proxyname = getServerAddressByName(lastServerIpUsed)
                 proxyip = getipaddressbyname(lastServerIpUsed)
@@ -341,10 +341,10 @@ Partial Public Class Form1
             MsgBox(My.Resources.AlreadyConnection)
         Else
             disconnectVpn(servername)
-            If v = 0 Then
+            If connectionMode = 0 Then
                 addVpnConfiguration(servername, "ip-au.tunnel.example")
                 DialVpn(servername)
-            ElseIf v = 1 Then
+            ElseIf connectionMode = 1 Then
                 Cursor = Cursors.WaitCursor
                 proxyname = getServerAddressByName(lastServerIpUsed)
                 proxyip = getipaddressbyname(lastServerIpUsed)
@@ -380,14 +380,14 @@ Partial Public Class Form1
         Else
 
             disconnectVpn(servername)
-            If v = 0 Then
+            If connectionMode = 0 Then
                 ' This entry dials l2tp-uk.tunnel.example, while the proxy lookups use
                 ' ip-uk.tunnel.example. lastServerIpUsed takes the dialed host, so the reconnect
                 ' menu item configures the same one.
                 lastServerIpUsed = "l2tp-uk.tunnel.example"
                 addVpnConfiguration(servername, lastServerIpUsed)
                 DialVpn(servername)
-            ElseIf v = 1 Then
+            ElseIf connectionMode = 1 Then
                 Cursor = Cursors.WaitCursor
                 proxyname = getServerAddressByName(lastServerIpUsed)
                 proxyip = getipaddressbyname(lastServerIpUsed)
@@ -423,10 +423,10 @@ Partial Public Class Form1
             MsgBox(My.Resources.AlreadyConnection)
         Else
             disconnectVpn(servername)
-            If v = 0 Then
+            If connectionMode = 0 Then
                 addVpnConfiguration(servername, "ip-fr.tunnel.example")
                 DialVpn(servername)
-            ElseIf v = 1 Then
+            ElseIf connectionMode = 1 Then
                 Cursor = Cursors.WaitCursor
                 proxyname = getServerAddressByName(lastServerIpUsed)
                 proxyip = getipaddressbyname(lastServerIpUsed)
@@ -461,10 +461,10 @@ Partial Public Class Form1
             MsgBox(My.Resources.AlreadyConnection)
         Else
             disconnectVpn(servername)
-            If v = 0 Then
+            If connectionMode = 0 Then
                 addVpnConfiguration(servername, "ip-de.tunnel.example")
                 DialVpn(servername)
-            ElseIf v = 1 Then
+            ElseIf connectionMode = 1 Then
                 Cursor = Cursors.WaitCursor
                 proxyname = getServerAddressByName(lastServerIpUsed)
                 proxyip = getipaddressbyname(lastServerIpUsed)
@@ -499,10 +499,10 @@ Partial Public Class Form1
             MsgBox(My.Resources.AlreadyConnection)
         Else
             disconnectVpn(servername)
-            If v = 0 Then
+            If connectionMode = 0 Then
                 addVpnConfiguration(servername, "ip-se.tunnel.example")
                 DialVpn(servername)
-            ElseIf v = 1 Then
+            ElseIf connectionMode = 1 Then
                 Cursor = Cursors.WaitCursor
                 proxyname = getServerAddressByName(lastServerIpUsed)
                 proxyip = getipaddressbyname(lastServerIpUsed)
@@ -537,10 +537,10 @@ Partial Public Class Form1
             MsgBox(My.Resources.AlreadyConnection)
         Else
             disconnectVpn(servername)
-            If v = 0 Then
+            If connectionMode = 0 Then
                 addVpnConfiguration(servername, "ip-nl.tunnel.example")
                 DialVpn(servername)
-            ElseIf v = 1 Then
+            ElseIf connectionMode = 1 Then
                 Cursor = Cursors.WaitCursor
                 proxyname = getServerAddressByName(lastServerIpUsed)
                 proxyip = getipaddressbyname(lastServerIpUsed)
@@ -574,10 +574,10 @@ Partial Public Class Form1
             MsgBox(My.Resources.AlreadyConnection)
         Else
             disconnectVpn(servername)
-            If v = 0 Then
+            If connectionMode = 0 Then
                 addVpnConfiguration(servername, "ip-lx.tunnel.example")
                 DialVpn(servername)
-            ElseIf v = 1 Then
+            ElseIf connectionMode = 1 Then
                 Cursor = Cursors.WaitCursor
                 proxyname = getServerAddressByName(lastServerIpUsed)
                 proxyip = getipaddressbyname(lastServerIpUsed)
@@ -612,10 +612,10 @@ Partial Public Class Form1
             MsgBox(My.Resources.AlreadyConnection)
         Else
             disconnectVpn(servername)
-            If v = 0 Then
+            If connectionMode = 0 Then
                 addVpnConfiguration(servername, "ip-ch.tunnel.example")
                 DialVpn(servername)
-            ElseIf v = 1 Then
+            ElseIf connectionMode = 1 Then
                 Cursor = Cursors.WaitCursor
                 proxyname = getServerAddressByName(lastServerIpUsed)
                 proxyip = getipaddressbyname(lastServerIpUsed)
@@ -650,10 +650,10 @@ Partial Public Class Form1
             MsgBox(My.Resources.AlreadyConnection)
         Else
             disconnectVpn(servername)
-            If v = 0 Then
+            If connectionMode = 0 Then
                 addVpnConfiguration(servername, "ip-it.tunnel.example")
                 DialVpn(servername)
-            ElseIf v = 1 Then
+            ElseIf connectionMode = 1 Then
                 Cursor = Cursors.WaitCursor
                 proxyname = getServerAddressByName(lastServerIpUsed)
                 proxyip = getipaddressbyname(lastServerIpUsed)
@@ -688,10 +688,10 @@ Partial Public Class Form1
             MsgBox(My.Resources.AlreadyConnection)
         Else
             disconnectVpn(servername)
-            If v = 0 Then
+            If connectionMode = 0 Then
                 addVpnConfiguration(servername, "ip-sp.tunnel.example")
                 DialVpn(servername)
-            ElseIf v = 1 Then
+            ElseIf connectionMode = 1 Then
                 Cursor = Cursors.WaitCursor
                 proxyname = getServerAddressByName(lastServerIpUsed)
                 proxyip = getipaddressbyname(lastServerIpUsed)

@@ -35,14 +35,14 @@ Partial Public Class Form1
         ' disconnectVpn runs for this serverName in both modes before anything new is started.
         disconnectVpn(serverName)
 
-        If v = 0 Then
+        If connectionMode = 0 Then
             'adding locally the selected vpn configuration
             addVpnConfiguration(serverName, "ip-ru.sybetor.com")
             ' DialVpn takes the same serverName that was just given to addVpnConfiguration, so the
             ' two names must stay equal.
             DialVpn(serverName)
 
-        ElseIf v = 1 Then
+        ElseIf connectionMode = 1 Then
             'HTTP PROXY SELECTED
             Me.Cursor = Cursors.WaitCursor
             ' Both lookups read lastServerIpUsed, which is set at the top of the handler, so that
@@ -94,12 +94,12 @@ Partial Public Class Form1
 
         disconnectVpn(serverName)
 
-        If v = 0 Then
+        If connectionMode = 0 Then
             'adding locally the selected vpn configuration
             addVpnConfiguration(serverName, "ip-tk.sybetor.com")
             DialVpn(serverName)
 
-        ElseIf v = 1 Then
+        ElseIf connectionMode = 1 Then
             'HTTP PROXY SELECTED
             Me.Cursor = Cursors.WaitCursor
             proxyname = getServerAddressByName(lastServerIpUsed) 'getting the proxy to be used
@@ -147,12 +147,12 @@ Partial Public Class Form1
 
         disconnectVpn(serverName)
 
-        If v = 0 Then
+        If connectionMode = 0 Then
             'adding locally the selected vpn configuration
             addVpnConfiguration(serverName, "ip-eg.sybetor.com")
             DialVpn(serverName)
 
-        ElseIf v = 1 Then
+        ElseIf connectionMode = 1 Then
             'HTTP PROXY SELECTED
             Me.Cursor = Cursors.WaitCursor
             proxyname = getServerAddressByName(lastServerIpUsed) 'getting the proxy to be used
@@ -200,12 +200,12 @@ Partial Public Class Form1
 
         disconnectVpn(serverName)
 
-        If v = 0 Then
+        If connectionMode = 0 Then
             'adding locally the selected vpn configuration
             addVpnConfiguration(serverName, "ip-in.sybetor.com")
             DialVpn(serverName)
 
-        ElseIf v = 1 Then
+        ElseIf connectionMode = 1 Then
             'HTTP PROXY SELECTED
             Me.Cursor = Cursors.WaitCursor
             proxyname = getServerAddressByName(lastServerIpUsed) 'getting the proxy to be used
@@ -253,12 +253,12 @@ Partial Public Class Form1
 
         disconnectVpn(serverName)
 
-        If v = 0 Then
+        If connectionMode = 0 Then
             'adding locally the selected vpn configuration
             addVpnConfiguration(serverName, "ip-sg.sybetor.com")
             DialVpn(serverName)
 
-        ElseIf v = 1 Then
+        ElseIf connectionMode = 1 Then
             'HTTP PROXY SELECTED
             Me.Cursor = Cursors.WaitCursor
             proxyname = getServerAddressByName(lastServerIpUsed) 'getting the proxy to be used
@@ -306,12 +306,12 @@ Partial Public Class Form1
 
         disconnectVpn(serverName)
 
-        If v = 0 Then
+        If connectionMode = 0 Then
             'adding locally the selected vpn configuration
             addVpnConfiguration(serverName, "ip-hk.sybetor.com")
             DialVpn(serverName)
 
-        ElseIf v = 1 Then
+        ElseIf connectionMode = 1 Then
             'HTTP PROXY SELECTED
             Me.Cursor = Cursors.WaitCursor
             proxyname = getServerAddressByName(lastServerIpUsed) 'getting the proxy to be used
@@ -359,12 +359,12 @@ Partial Public Class Form1
 
         disconnectVpn(serverName)
 
-        If v = 0 Then
+        If connectionMode = 0 Then
             'adding locally the selected vpn configuration
             addVpnConfiguration(serverName, "ip-jp.sybetor.com")
             DialVpn(serverName)
 
-        ElseIf v = 1 Then
+        ElseIf connectionMode = 1 Then
             'HTTP PROXY SELECTED
             Me.Cursor = Cursors.WaitCursor
             proxyname = getServerAddressByName(lastServerIpUsed) 'getting the proxy to be used
@@ -412,12 +412,12 @@ Partial Public Class Form1
 
         disconnectVpn(serverName)
 
-        If v = 0 Then
+        If connectionMode = 0 Then
             'adding locally the selected vpn configuration
             addVpnConfiguration(serverName, "ip-bg.sybetor.com")
             DialVpn(serverName)
 
-        ElseIf v = 1 Then
+        ElseIf connectionMode = 1 Then
             'HTTP PROXY SELECTED
             Me.Cursor = Cursors.WaitCursor
             proxyname = getServerAddressByName(lastServerIpUsed) 'getting the proxy to be used
@@ -465,12 +465,12 @@ Partial Public Class Form1
 
         disconnectVpn(serverName)
 
-        If v = 0 Then
+        If connectionMode = 0 Then
             'adding locally the selected vpn configuration
             addVpnConfiguration(serverName, "ip-ro.sybetor.com")
             DialVpn(serverName)
 
-        ElseIf v = 1 Then
+        ElseIf connectionMode = 1 Then
             'HTTP PROXY SELECTED
             Me.Cursor = Cursors.WaitCursor
             proxyname = getServerAddressByName(lastServerIpUsed) 'getting the proxy to be used
@@ -518,12 +518,12 @@ Partial Public Class Form1
 
         disconnectVpn(serverName)
 
-        If v = 0 Then
+        If connectionMode = 0 Then
             'adding locally the selected vpn configuration
             addVpnConfiguration(serverName, "ip-cz.sybetor.com")
             DialVpn(serverName)
 
-        ElseIf v = 1 Then
+        ElseIf connectionMode = 1 Then
             'HTTP PROXY SELECTED
             Me.Cursor = Cursors.WaitCursor
             proxyname = getServerAddressByName(lastServerIpUsed) 'getting the proxy to be used
@@ -571,12 +571,12 @@ Partial Public Class Form1
 
         disconnectVpn(serverName)
 
-        If v = 0 Then
+        If connectionMode = 0 Then
             'adding locally the selected vpn configuration
             addVpnConfiguration(serverName, "ip-cl.sybetor.com")
             DialVpn(serverName)
 
-        ElseIf v = 1 Then
+        ElseIf connectionMode = 1 Then
             'HTTP PROXY SELECTED
             Me.Cursor = Cursors.WaitCursor
             proxyname = getServerAddressByName(lastServerIpUsed) 'getting the proxy to be used
@@ -623,12 +623,12 @@ Partial Public Class Form1
 
         disconnectVpn(serverName)
 
-        If v = 0 Then
+        If connectionMode = 0 Then
             'adding locally the selected vpn configuration
             addVpnConfiguration(serverName, "ip-is.sybetor.com")
             DialVpn(serverName)
 
-        ElseIf v = 1 Then
+        ElseIf connectionMode = 1 Then
             'HTTP PROXY SELECTED
             Me.Cursor = Cursors.WaitCursor
             proxyname = getServerAddressByName(lastServerIpUsed) 'getting the proxy to be used
@@ -676,12 +676,12 @@ Partial Public Class Form1
 
         disconnectVpn(serverName)
 
-        If v = 0 Then
+        If connectionMode = 0 Then
             'adding locally the selected vpn configuration
             addVpnConfiguration(serverName, "ip-pl.sybetor.com")
             DialVpn(serverName)
 
-        ElseIf v = 1 Then
+        ElseIf connectionMode = 1 Then
             'HTTP PROXY SELECTED
             Me.Cursor = Cursors.WaitCursor
             proxyname = getServerAddressByName(lastServerIpUsed) 'getting the proxy to be used
@@ -729,12 +729,12 @@ Partial Public Class Form1
 
         disconnectVpn(serverName)
 
-        If v = 0 Then
+        If connectionMode = 0 Then
             'adding locally the selected vpn configuration
             addVpnConfiguration(serverName, "ip-as.sybetor.com")
             DialVpn(serverName)
 
-        ElseIf v = 1 Then
+        ElseIf connectionMode = 1 Then
             'HTTP PROXY SELECTED
             Me.Cursor = Cursors.WaitCursor
             proxyname = getServerAddressByName(lastServerIpUsed) 'getting the proxy to be used
@@ -782,12 +782,12 @@ Partial Public Class Form1
 
         disconnectVpn(serverName)
 
-        If v = 0 Then
+        If connectionMode = 0 Then
             'adding locally the selected vpn configuration
             addVpnConfiguration(serverName, "ip-hg.sybetor.com")
             DialVpn(serverName)
 
-        ElseIf v = 1 Then
+        ElseIf connectionMode = 1 Then
             'HTTP PROXY SELECTED
             Me.Cursor = Cursors.WaitCursor
             proxyname = getServerAddressByName(lastServerIpUsed) 'getting the proxy to be used
@@ -835,12 +835,12 @@ Partial Public Class Form1
 
         disconnectVpn(serverName)
 
-        If v = 0 Then
+        If connectionMode = 0 Then
             'adding locally the selected vpn configuration
             addVpnConfiguration(serverName, "ip-pa.sybetor.com")
             DialVpn(serverName)
 
-        ElseIf v = 1 Then
+        ElseIf connectionMode = 1 Then
             'HTTP PROXY SELECTED
             Me.Cursor = Cursors.WaitCursor
             ' As in the other handlers, the proxy lookups read lastServerIpUsed, not the literal

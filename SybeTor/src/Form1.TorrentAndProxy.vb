@@ -282,9 +282,9 @@ Partial Public Class Form1
 
 
     Private Sub ProxyCheck_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ProxyCheck.Tick
-        ' v is 1 in proxy mode and 0 in VPN mode. Random_Button is disabled only while in proxy
-        ' mode.
-        If v = 1 Then
+        ' connectionMode is 1 in proxy mode and 0 in VPN mode. Random_Button is disabled only while
+        ' in proxy mode.
+        If connectionMode = 1 Then
 
             Random_Button.Enabled = False
 
@@ -348,7 +348,7 @@ Partial Public Class Form1
             End If
             ConnectLastServerToolStripMenuItem.Enabled = False
 
-        ElseIf v = 0 Then
+        ElseIf connectionMode = 0 Then
             Random_Button.Enabled = True
 
 
@@ -421,12 +421,12 @@ Partial Public Class Form1
     End Sub
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
-        If v = 0 Then
-            v = 1
+        If connectionMode = 0 Then
+            connectionMode = 1
             Button1.BackgroundImage = My.Resources.VPN
             ClickOnFlag.Text = My.Resources.ClickOnFlagProxy
-        ElseIf v = 1 Then
-            v = 0
+        ElseIf connectionMode = 1 Then
+            connectionMode = 0
             Button1.BackgroundImage = My.Resources.Proxy
             ClickOnFlag.Text = My.Resources.ClickOnFlag
         End If
@@ -443,7 +443,7 @@ Partial Public Class Form1
             MsgBox(My.Resources.StillConnectedStop)
 
         Else
-            If v = 1 And lstatus.BackColor = Color.Green Then
+            If connectionMode = 1 And lstatus.BackColor = Color.Green Then
                 MsgBox(My.Resources.ToUseTheVpn)
 
             End If
@@ -454,9 +454,9 @@ Partial Public Class Form1
 
     Private Sub Button1_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button1.MouseHover
 
-        If v = 0 Then
+        If connectionMode = 0 Then
             ToolTip.SetToolTip(Button1, "Change to Proxy")
-        ElseIf v = 1 Then
+        ElseIf connectionMode = 1 Then
             ToolTip.SetToolTip(Button1, "Change to VPN")
         End If
     End Sub

@@ -91,7 +91,7 @@ Partial Public Class Form1
     Public proxyip As String = ""
     Public Chrome As Integer = 0
     Public Firefox As Integer = 0
-    Public v As Integer = 0
+    Public connectionMode As Integer = 0
     Private Sensitivity As Integer = 20
 
     ''' <summary>

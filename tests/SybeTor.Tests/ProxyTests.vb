@@ -37,7 +37,7 @@ Public Class ProxyTests
 
     Private Shared Sub ProxyMode(ui As Ui)
         Ui.Click(ui.Form.Button1)
-        Assert.Equal(1, ui.Form.v)
+        Assert.Equal(1, ui.Form.connectionMode)
     End Sub
 
     <Fact>
