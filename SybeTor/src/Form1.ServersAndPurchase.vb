@@ -49,16 +49,16 @@ Partial Public Class Form1
             ' assignment must stay ahead of this point.
             proxyname = getServerAddressByName(lastServerIpUsed) 'getting the proxy to be used
             proxyip = getipaddressbyname(lastServerIpUsed)
-            Dim cod As String
+            Dim authResult As String
             ' Only "OK" and "KO" are handled. Any other return leaves the wait cursor in place and
             ' shows no message.
-            cod = AuthenticateProxy(proxyname)
-            If (cod = "OK") Then
+            authResult = AuthenticateProxy(proxyname)
+            If (authResult = "OK") Then
                 ProxyConnection(proxyname, proxyip) 'start routine Proxy Connection
                 Me.Cursor = Cursors.Default
                 lipaddress.Text = My.Resources.YourIpAddress & proxyip
                 lipaddress.BackColor = Color.Green
-            ElseIf (cod = "KO") Then
+            ElseIf (authResult = "KO") Then
                 Me.Cursor = Cursors.Default
                 Dim message As String
                 message = My.Resources.ProxyConnError
@@ -104,14 +104,14 @@ Partial Public Class Form1
             Me.Cursor = Cursors.WaitCursor
             proxyname = getServerAddressByName(lastServerIpUsed) 'getting the proxy to be used
             proxyip = getipaddressbyname(lastServerIpUsed)
-            Dim cod As String
-            cod = AuthenticateProxy(proxyname)
-            If (cod = "OK") Then
+            Dim authResult As String
+            authResult = AuthenticateProxy(proxyname)
+            If (authResult = "OK") Then
                 ProxyConnection(proxyname, proxyip) 'start routine Proxy Connection
                 Me.Cursor = Cursors.Default
                 lipaddress.Text = My.Resources.YourIpAddress & proxyip
                 lipaddress.BackColor = Color.Green
-            ElseIf (cod = "KO") Then
+            ElseIf (authResult = "KO") Then
                 Me.Cursor = Cursors.Default
                 Dim message As String
                 message = My.Resources.ProxyConnError
@@ -157,14 +157,14 @@ Partial Public Class Form1
             Me.Cursor = Cursors.WaitCursor
             proxyname = getServerAddressByName(lastServerIpUsed) 'getting the proxy to be used
             proxyip = getipaddressbyname(lastServerIpUsed)
-            Dim cod As String
-            cod = AuthenticateProxy(proxyname)
-            If (cod = "OK") Then
+            Dim authResult As String
+            authResult = AuthenticateProxy(proxyname)
+            If (authResult = "OK") Then
                 ProxyConnection(proxyname, proxyip) 'start routine Proxy Connection
                 Me.Cursor = Cursors.Default
                 lipaddress.Text = My.Resources.YourIpAddress & proxyip
                 lipaddress.BackColor = Color.Green
-            ElseIf (cod = "KO") Then
+            ElseIf (authResult = "KO") Then
                 Me.Cursor = Cursors.Default
                 Dim message As String
                 message = My.Resources.ProxyConnError
@@ -210,14 +210,14 @@ Partial Public Class Form1
             Me.Cursor = Cursors.WaitCursor
             proxyname = getServerAddressByName(lastServerIpUsed) 'getting the proxy to be used
             proxyip = getipaddressbyname(lastServerIpUsed)
-            Dim cod As String
-            cod = AuthenticateProxy(proxyname)
-            If (cod = "OK") Then
+            Dim authResult As String
+            authResult = AuthenticateProxy(proxyname)
+            If (authResult = "OK") Then
                 ProxyConnection(proxyname, proxyip) 'start routine Proxy Connection
                 Me.Cursor = Cursors.Default
                 lipaddress.Text = My.Resources.YourIpAddress & proxyip
                 lipaddress.BackColor = Color.Green
-            ElseIf (cod = "KO") Then
+            ElseIf (authResult = "KO") Then
                 Me.Cursor = Cursors.Default
                 Dim message As String
                 message = My.Resources.ProxyConnError
@@ -263,14 +263,14 @@ Partial Public Class Form1
             Me.Cursor = Cursors.WaitCursor
             proxyname = getServerAddressByName(lastServerIpUsed) 'getting the proxy to be used
             proxyip = getipaddressbyname(lastServerIpUsed)
-            Dim cod As String
-            cod = AuthenticateProxy(proxyname)
-            If (cod = "OK") Then
+            Dim authResult As String
+            authResult = AuthenticateProxy(proxyname)
+            If (authResult = "OK") Then
                 ProxyConnection(proxyname, proxyip) 'start routine Proxy Connection
                 Me.Cursor = Cursors.Default
                 lipaddress.Text = My.Resources.YourIpAddress & proxyip
                 lipaddress.BackColor = Color.Green
-            ElseIf (cod = "KO") Then
+            ElseIf (authResult = "KO") Then
                 Me.Cursor = Cursors.Default
                 Dim message As String
                 message = My.Resources.ProxyConnError
@@ -316,14 +316,14 @@ Partial Public Class Form1
             Me.Cursor = Cursors.WaitCursor
             proxyname = getServerAddressByName(lastServerIpUsed) 'getting the proxy to be used
             proxyip = getipaddressbyname(lastServerIpUsed)
-            Dim cod As String
-            cod = AuthenticateProxy(proxyname)
-            If (cod = "OK") Then
+            Dim authResult As String
+            authResult = AuthenticateProxy(proxyname)
+            If (authResult = "OK") Then
                 ProxyConnection(proxyname, proxyip) 'start routine Proxy Connection
                 Me.Cursor = Cursors.Default
                 lipaddress.Text = My.Resources.YourIpAddress & proxyip
                 lipaddress.BackColor = Color.Green
-            ElseIf (cod = "KO") Then
+            ElseIf (authResult = "KO") Then
                 Me.Cursor = Cursors.Default
                 Dim message As String
                 message = My.Resources.ProxyConnError
@@ -369,14 +369,14 @@ Partial Public Class Form1
             Me.Cursor = Cursors.WaitCursor
             proxyname = getServerAddressByName(lastServerIpUsed) 'getting the proxy to be used
             proxyip = getipaddressbyname(lastServerIpUsed)
-            Dim cod As String
-            cod = AuthenticateProxy(proxyname)
-            If (cod = "OK") Then
+            Dim authResult As String
+            authResult = AuthenticateProxy(proxyname)
+            If (authResult = "OK") Then
                 ProxyConnection(proxyname, proxyip) 'start routine Proxy Connection
                 Me.Cursor = Cursors.Default
                 lipaddress.Text = My.Resources.YourIpAddress & proxyip
                 lipaddress.BackColor = Color.Green
-            ElseIf (cod = "KO") Then
+            ElseIf (authResult = "KO") Then
                 Me.Cursor = Cursors.Default
                 Dim message As String
                 message = My.Resources.ProxyConnError
@@ -422,14 +422,14 @@ Partial Public Class Form1
             Me.Cursor = Cursors.WaitCursor
             proxyname = getServerAddressByName(lastServerIpUsed) 'getting the proxy to be used
             proxyip = getipaddressbyname(lastServerIpUsed)
-            Dim cod As String
-            cod = AuthenticateProxy(proxyname)
-            If (cod = "OK") Then
+            Dim authResult As String
+            authResult = AuthenticateProxy(proxyname)
+            If (authResult = "OK") Then
                 ProxyConnection(proxyname, proxyip) 'start routine Proxy Connection
                 Me.Cursor = Cursors.Default
                 lipaddress.Text = My.Resources.YourIpAddress & proxyip
                 lipaddress.BackColor = Color.Green
-            ElseIf (cod = "KO") Then
+            ElseIf (authResult = "KO") Then
                 Me.Cursor = Cursors.Default
                 Dim message As String
                 message = My.Resources.ProxyConnError
@@ -475,14 +475,14 @@ Partial Public Class Form1
             Me.Cursor = Cursors.WaitCursor
             proxyname = getServerAddressByName(lastServerIpUsed) 'getting the proxy to be used
             proxyip = getipaddressbyname(lastServerIpUsed)
-            Dim cod As String
-            cod = AuthenticateProxy(proxyname)
-            If (cod = "OK") Then
+            Dim authResult As String
+            authResult = AuthenticateProxy(proxyname)
+            If (authResult = "OK") Then
                 ProxyConnection(proxyname, proxyip) 'start routine Proxy Connection
                 Me.Cursor = Cursors.Default
                 lipaddress.Text = My.Resources.YourIpAddress & proxyip
                 lipaddress.BackColor = Color.Green
-            ElseIf (cod = "KO") Then
+            ElseIf (authResult = "KO") Then
                 Me.Cursor = Cursors.Default
                 Dim message As String
                 message = My.Resources.ProxyConnError
@@ -528,14 +528,14 @@ Partial Public Class Form1
             Me.Cursor = Cursors.WaitCursor
             proxyname = getServerAddressByName(lastServerIpUsed) 'getting the proxy to be used
             proxyip = getipaddressbyname(lastServerIpUsed)
-            Dim cod As String
-            cod = AuthenticateProxy(proxyname)
-            If (cod = "OK") Then
+            Dim authResult As String
+            authResult = AuthenticateProxy(proxyname)
+            If (authResult = "OK") Then
                 ProxyConnection(proxyname, proxyip) 'start routine Proxy Connection
                 Me.Cursor = Cursors.Default
                 lipaddress.Text = My.Resources.YourIpAddress & proxyip
                 lipaddress.BackColor = Color.Green
-            ElseIf (cod = "KO") Then
+            ElseIf (authResult = "KO") Then
                 Me.Cursor = Cursors.Default
                 Dim message As String
                 message = My.Resources.ProxyConnError
@@ -581,14 +581,14 @@ Partial Public Class Form1
             Me.Cursor = Cursors.WaitCursor
             proxyname = getServerAddressByName(lastServerIpUsed) 'getting the proxy to be used
             proxyip = getipaddressbyname(lastServerIpUsed)
-            Dim cod As String
-            cod = AuthenticateProxy(proxyname)
-            If (cod = "OK") Then
+            Dim authResult As String
+            authResult = AuthenticateProxy(proxyname)
+            If (authResult = "OK") Then
                 ProxyConnection(proxyname, proxyip) 'start routine Proxy Connection
                 Me.Cursor = Cursors.Default
                 lipaddress.Text = My.Resources.YourIpAddress & proxyip
                 lipaddress.BackColor = Color.Green
-            ElseIf (cod = "KO") Then
+            ElseIf (authResult = "KO") Then
                 Me.Cursor = Cursors.Default
                 Dim message As String
                 message = My.Resources.ProxyConnError
@@ -633,14 +633,14 @@ Partial Public Class Form1
             Me.Cursor = Cursors.WaitCursor
             proxyname = getServerAddressByName(lastServerIpUsed) 'getting the proxy to be used
             proxyip = getipaddressbyname(lastServerIpUsed)
-            Dim cod As String
-            cod = AuthenticateProxy(proxyname)
-            If (cod = "OK") Then
+            Dim authResult As String
+            authResult = AuthenticateProxy(proxyname)
+            If (authResult = "OK") Then
                 ProxyConnection(proxyname, proxyip) 'start routine Proxy Connection
                 Me.Cursor = Cursors.Default
                 lipaddress.Text = My.Resources.YourIpAddress & proxyip
                 lipaddress.BackColor = Color.Green
-            ElseIf (cod = "KO") Then
+            ElseIf (authResult = "KO") Then
                 Me.Cursor = Cursors.Default
                 Dim message As String
                 message = My.Resources.ProxyConnError
@@ -686,14 +686,14 @@ Partial Public Class Form1
             Me.Cursor = Cursors.WaitCursor
             proxyname = getServerAddressByName(lastServerIpUsed) 'getting the proxy to be used
             proxyip = getipaddressbyname(lastServerIpUsed)
-            Dim cod As String
-            cod = AuthenticateProxy(proxyname)
-            If (cod = "OK") Then
+            Dim authResult As String
+            authResult = AuthenticateProxy(proxyname)
+            If (authResult = "OK") Then
                 ProxyConnection(proxyname, proxyip) 'start routine Proxy Connection
                 Me.Cursor = Cursors.Default
                 lipaddress.Text = My.Resources.YourIpAddress & proxyip
                 lipaddress.BackColor = Color.Green
-            ElseIf (cod = "KO") Then
+            ElseIf (authResult = "KO") Then
                 Me.Cursor = Cursors.Default
                 Dim message As String
                 message = My.Resources.ProxyConnError
@@ -739,14 +739,14 @@ Partial Public Class Form1
             Me.Cursor = Cursors.WaitCursor
             proxyname = getServerAddressByName(lastServerIpUsed) 'getting the proxy to be used
             proxyip = getipaddressbyname(lastServerIpUsed)
-            Dim cod As String
-            cod = AuthenticateProxy(proxyname)
-            If (cod = "OK") Then
+            Dim authResult As String
+            authResult = AuthenticateProxy(proxyname)
+            If (authResult = "OK") Then
                 ProxyConnection(proxyname, proxyip) 'start routine Proxy Connection
                 Me.Cursor = Cursors.Default
                 lipaddress.Text = My.Resources.YourIpAddress & proxyip
                 lipaddress.BackColor = Color.Green
-            ElseIf (cod = "KO") Then
+            ElseIf (authResult = "KO") Then
                 Me.Cursor = Cursors.Default
                 Dim message As String
                 message = My.Resources.ProxyConnError
@@ -792,14 +792,14 @@ Partial Public Class Form1
             Me.Cursor = Cursors.WaitCursor
             proxyname = getServerAddressByName(lastServerIpUsed) 'getting the proxy to be used
             proxyip = getipaddressbyname(lastServerIpUsed)
-            Dim cod As String
-            cod = AuthenticateProxy(proxyname)
-            If (cod = "OK") Then
+            Dim authResult As String
+            authResult = AuthenticateProxy(proxyname)
+            If (authResult = "OK") Then
                 ProxyConnection(proxyname, proxyip) 'start routine Proxy Connection
                 Me.Cursor = Cursors.Default
                 lipaddress.Text = My.Resources.YourIpAddress & proxyip
                 lipaddress.BackColor = Color.Green
-            ElseIf (cod = "KO") Then
+            ElseIf (authResult = "KO") Then
                 Me.Cursor = Cursors.Default
                 Dim message As String
                 message = My.Resources.ProxyConnError
@@ -847,14 +847,14 @@ Partial Public Class Form1
             ' passed to addVpnConfiguration.
             proxyname = getServerAddressByName(lastServerIpUsed)
             proxyip = getipaddressbyname(lastServerIpUsed)
-            Dim cod As String
-            cod = AuthenticateProxy(proxyname)
-            If (cod = "OK") Then
+            Dim authResult As String
+            authResult = AuthenticateProxy(proxyname)
+            If (authResult = "OK") Then
                 ProxyConnection(proxyname, proxyip) 'start routine Proxy Connection
                 Me.Cursor = Cursors.Default
                 lipaddress.Text = My.Resources.YourIpAddress & proxyip
                 lipaddress.BackColor = Color.Green
-            ElseIf (cod = "KO") Then
+            ElseIf (authResult = "KO") Then
                 Me.Cursor = Cursors.Default
                 Dim message As String
                 message = My.Resources.ProxyConnError
