@@ -864,11 +864,7 @@ Partial Public Class Form1
 
     End Sub
 
-    ''' <summary>
-    ''' The Handles clause, not the method name, decides which button runs this. This one serves
-    ''' Buy1month.
-    ''' </summary>
-    Private Sub Buy1month2_Click(sender As System.Object, e As System.EventArgs) Handles Buy1month.Click
+    Private Sub Buy1month_Click(sender As System.Object, e As System.EventArgs) Handles Buy1month.Click
 
         ' The second argument is the plan length in months, passed as a string: "1" here, "6" and
         ' "12" in the handlers below.
@@ -878,10 +874,9 @@ Partial Public Class Form1
     End Sub
 
     ''' <summary>
-    ''' This handler is bound to Buy6months through its Handles clause, although its name says 1
-    ''' month.
+    ''' This handler is bound to Buy6months through its Handles clause.
     ''' </summary>
-    Private Sub Buy1month3_Click(sender As System.Object, e As System.EventArgs) Handles Buy6months.Click
+    Private Sub Buy6months_Click(sender As System.Object, e As System.EventArgs) Handles Buy6months.Click
 
         ' "6" is the month count for the six-month plan.
         select_payment.setup(userName, "6", garrofenurl)
@@ -890,10 +885,9 @@ Partial Public Class Form1
     End Sub
 
     ''' <summary>
-    ''' This handler is bound to Buy1year through its Handles clause, although its name says 1
-    ''' month.
+    ''' This handler is bound to Buy1year through its Handles clause.
     ''' </summary>
-    Private Sub Buy1month4_Click(sender As System.Object, e As System.EventArgs) Handles Buy1year.Click
+    Private Sub Buy1year_Click(sender As System.Object, e As System.EventArgs) Handles Buy1year.Click
 
         ' A year is passed as "12" months, not as a separate year value.
         select_payment.setup(userName, "12", garrofenurl)

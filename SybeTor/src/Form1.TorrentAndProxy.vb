@@ -464,7 +464,7 @@ Partial Public Class Form1
     ''' <summary>
     ''' Stop is refused while a dial is in progress.
     ''' </summary>
-    Private Sub StoP_Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Stop_Button.Click
+    Private Sub Stop_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Stop_Button.Click
         If Dialer.IsBusy Then
             MsgBox(My.Resources.AlreadyConnection)
             Return

@@ -24,7 +24,7 @@ Public Class select_payment
 
     End Sub
 
-    Private Sub Paypal_Button1_Click(sender As Object, e As EventArgs) Handles Paypal_Button.Click
+    Private Sub Paypal_Button_Click(sender As Object, e As EventArgs) Handles Paypal_Button.Click
 
         Dim outputUrl As String
 
@@ -58,7 +58,7 @@ Public Class select_payment
 
     End Sub
 
-    Private Sub Liberty_Button1_Click(sender As Object, e As EventArgs) Handles Liberty_Button.Click
+    Private Sub Liberty_Button_Click(sender As Object, e As EventArgs) Handles Liberty_Button.Click
 
         Dim outputUrl As String
 
