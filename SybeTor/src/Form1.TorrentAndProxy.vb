@@ -203,13 +203,13 @@ Partial Public Class Form1
     ''' </summary>
     Public Sub ProxyConnection(ByVal ServerProxyName As String, ByVal ServerProxyIP As String)
 
-        Dim path2 As String = "HKEY_LOCAL_MACHINE"
-        Dim proxy_server() As String = {"SOFTWARE\Clients\StartMenuInternet\Google Chrome\shell\open\command", "SOFTWARE\Clients\StartMenuInternet\FIREFOX.EXE\shell\open\command", "SOFTWARE\Clients\StartMenuInternet\IEXPLORE.EXE\shell\open\command"}
-        Dim brawsers_path() As String = {path2 + "\" + proxy_server(0), path2 + "\" + proxy_server(1), path2 + "\" + proxy_server(2)}
-        Dim brawsers() As String = {CStr(Registry.GetValue(brawsers_path(0), "", "")), CStr(Registry.GetValue(brawsers_path(1), "", "")), CStr(Registry.GetValue(brawsers_path(2), "", ""))}
+        Dim hive As String = "HKEY_LOCAL_MACHINE"
+        Dim browser_keys() As String = {"SOFTWARE\Clients\StartMenuInternet\Google Chrome\shell\open\command", "SOFTWARE\Clients\StartMenuInternet\FIREFOX.EXE\shell\open\command", "SOFTWARE\Clients\StartMenuInternet\IEXPLORE.EXE\shell\open\command"}
+        Dim browser_key_paths() As String = {hive + "\" + browser_keys(0), hive + "\" + browser_keys(1), hive + "\" + browser_keys(2)}
+        Dim browsers() As String = {CStr(Registry.GetValue(browser_key_paths(0), "", "")), CStr(Registry.GetValue(browser_key_paths(1), "", "")), CStr(Registry.GetValue(browser_key_paths(2), "", ""))}
 
 
-        If brawsers(0) <> Nothing Then
+        If browsers(0) <> Nothing Then
             For Each proc As Process In Process.GetProcessesByName("chrome")
                 Try
                     Cursor = Cursors.WaitCursor
@@ -225,7 +225,7 @@ Partial Public Class Form1
             ' ProxyCheck_Tick and closebrowser read Chrome and Firefox as 1 for launched by this
             ' client and 0 for not launched.
             Chrome = 1
-        ElseIf brawsers(1) <> Nothing Then
+        ElseIf browsers(1) <> Nothing Then
             For Each proc As Process In Process.GetProcessesByName("firefox")
 
                 Try
@@ -267,11 +267,11 @@ Partial Public Class Form1
                 MessageBox.Show(ex.Message)
             End Try
 
-            Process.Start(brawsers(1))
+            Process.Start(browsers(1))
             ' Set even when the prefs.js edit failed.
             Firefox = 1
 
-        ElseIf brawsers(0) = Nothing And brawsers(1) = Nothing Then
+        ElseIf browsers(0) = Nothing And browsers(1) = Nothing Then
             ' Reached only when neither browser is registered. It offers download links instead of
             ' connecting.
             Chrome_Firefox.Show()
