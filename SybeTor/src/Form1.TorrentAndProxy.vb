@@ -67,19 +67,19 @@ Partial Public Class Form1
         End If
 
 
-        Dim proc1 As Process
-        Dim proc2 As Process
-        Dim proc3 As Process
+        Dim bittorrent As Process
+        Dim emule As Process
+        Dim utorrent As Process
 
 
         ' The process list is fetched again here, so processes started after the path scan are
         ' killed too.
-        For Each proc1 In Diagnostics.Process.GetProcessesByName("BitTorrent")
+        For Each bittorrent In Diagnostics.Process.GetProcessesByName("BitTorrent")
             Try
-                proc1.Kill()
+                bittorrent.Kill()
                 ' WaitForExit blocks the tick until the process is gone, so the next tick does not
                 ' find it again.
-                proc1.WaitForExit()
+                bittorrent.WaitForExit()
 
             Catch ex As Exception
                 MsgBox(ex.Message)
@@ -87,10 +87,10 @@ Partial Public Class Form1
 
         Next
 
-        For Each proc2 In Diagnostics.Process.GetProcessesByName("emule")
+        For Each emule In Diagnostics.Process.GetProcessesByName("emule")
             Try
-                proc2.Kill()
-                proc2.WaitForExit()
+                emule.Kill()
+                emule.WaitForExit()
 
             Catch ex As Exception
                 MsgBox(ex.Message)
@@ -98,10 +98,10 @@ Partial Public Class Form1
 
         Next
 
-        For Each proc3 In Diagnostics.Process.GetProcessesByName("utorrent")
+        For Each utorrent In Diagnostics.Process.GetProcessesByName("utorrent")
             Try
-                proc3.Kill()
-                proc3.WaitForExit()
+                utorrent.Kill()
+                utorrent.WaitForExit()
 
             Catch ex As Exception
 
