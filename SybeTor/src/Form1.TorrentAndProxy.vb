@@ -243,8 +243,8 @@ Partial Public Class Form1
                 ' fails and the message box shows the error, but Firefox is still started with its
                 ' old settings.
                 Dim appDataFolder As New DirectoryInfo(System.Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) + "\Mozilla\Firefox\Profiles\")
-                Dim appDataFolder2 As DirectoryInfo() = appDataFolder.GetDirectories("*.default")
-                Dim prefJsFile As String = appDataFolder2(0).FullName & "\prefs.js"
+                Dim defaultProfiles As DirectoryInfo() = appDataFolder.GetDirectories("*.default")
+                Dim prefJsFile As String = defaultProfiles(0).FullName & "\prefs.js"
 
                 If File.Exists(prefJsFile) Then
                     Dim sr As New StreamReader(prefJsFile)
@@ -366,9 +366,9 @@ Partial Public Class Form1
 
         Try
             Dim appDataFolder As New DirectoryInfo(System.Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) + "\Mozilla\Firefox\Profiles\")
-            Dim appDataFolder2 As DirectoryInfo() = appDataFolder.GetDirectories("*.default")
+            Dim defaultProfiles As DirectoryInfo() = appDataFolder.GetDirectories("*.default")
 
-            Dim prefJsFile As String = appDataFolder2(0).FullName & "\prefs.js"
+            Dim prefJsFile As String = defaultProfiles(0).FullName & "\prefs.js"
 
             If File.Exists(prefJsFile) Then
                 Dim sr As New StreamReader(prefJsFile)
