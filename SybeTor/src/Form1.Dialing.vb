@@ -720,19 +720,19 @@ Partial Public Class Form1
             ' name with no dot, or one starting with a dot (pos of 0 or 1), is sent whole.
             Dim pos As Integer = InStr(name, ".")
 
-            Dim namep As String
+            Dim firstLabel As String
 
             If pos > 1 Then
 
-                namep = Mid(name, 1, pos - 1)
+                firstLabel = Mid(name, 1, pos - 1)
 
             Else
 
-                namep = name
+                firstLabel = name
 
             End If
 
-            url = "http://dns.vpnresolver.example/getip.php?name=" & namep
+            url = "http://dns.vpnresolver.example/getip.php?name=" & firstLabel
             cWeb.Headers.Add("user-agent", "Mozilla/4.0 (compatible; MSIE 6.0; Windows NT 5.2; .NET CLR 1.0.3705;)")
 
             Try
@@ -815,7 +815,7 @@ Partial Public Class Form1
 
     End Function
 
-    Public Function checkdnspoisoning(ByVal namep As String) As Boolean
+    Public Function checkdnspoisoning(ByVal domain As String) As Boolean
 
         Dim hostEntry As System.Net.IPHostEntry
 
@@ -823,7 +823,7 @@ Partial Public Class Form1
 
         Dim oneAddress As String
 
-        Dim name As String = "test." & namep
+        Dim name As String = "test." & domain
 
         ' Any failure here leaves oneAddress empty, whether the lookup throws or the list is
         ' empty, so the result is True. Only the one fixed address returns False.
