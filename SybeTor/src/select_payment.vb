@@ -16,11 +16,11 @@ Public Class select_payment
     ''' Call this before either button is clicked, because both click handlers read orderRef and
     ''' orderMonths.
     ''' </summary>
-    Public Sub setup(orderreference As String, order_months As String, kurl As String)
+    Public Sub setup(orderreference As String, order_months As String, serviceUrl As String)
 
         Me.orderRef = orderreference
         Me.orderMonths = order_months
-        Me.garrofenUrl = kurl
+        Me.garrofenUrl = serviceUrl
 
     End Sub
 
