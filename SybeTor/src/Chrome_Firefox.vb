@@ -11,15 +11,13 @@ Public Class Chrome_Firefox
     End Sub
 
     Private Sub PictureBox1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PictureBox1.Click
-        Dim chrome_site As String = "https://www.google.com/intl/en/chrome/browser/"
-        Process.Start(chrome_site)
+        Process.Start("https://www.google.com/intl/en/chrome/browser/")
         Me.Close()
 
     End Sub
 
     Private Sub PictureBox2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PictureBox2.Click
-        Dim firefox_site As String = "http://www.mozilla.org/en-US/firefox/new/"
-        Process.Start(firefox_site)
+        Process.Start("http://www.mozilla.org/en-US/firefox/new/")
         Me.Close()
     End Sub
 

@@ -89,15 +89,11 @@ Partial Public Class Form1
     ''' builds the same link, so change both together.
     ''' </summary>
     Private Sub SupportToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SupportToolStripMenuItem.Click
-        Dim LinkToClick As String
-        LinkToClick = "https://support.helpdesk.example/app/index.php?name=WINDOWS_NOT_CHANGE_" + userName
-        Process.Start(LinkToClick)
+        Process.Start("https://support.helpdesk.example/app/index.php?name=WINDOWS_NOT_CHANGE_" + userName)
     End Sub
 
     Private Sub HomePToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles HomePToolStripMenuItem.Click
-        Dim LinkToClick As String
-        LinkToClick = "http://203.0.113.10/app/index.html"
-        Process.Start(LinkToClick)
+        Process.Start("http://203.0.113.10/app/index.html")
     End Sub
 
     ''' <summary>
@@ -120,28 +116,20 @@ Partial Public Class Form1
     End Sub
 
     Private Sub Facebook_button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Facebook_button1.Click
-        Dim LinkToClick As String
-        LinkToClick = "https://www.facebook.com/ExampleTunnelService"
-        Process.Start(LinkToClick)
+        Process.Start("https://www.facebook.com/ExampleTunnelService")
     End Sub
 
     Private Sub Info_Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Info_Button1.Click
-        Dim LinkToClick As String
-        LinkToClick = "https://support.helpdesk.example/app/index.php?name=WINDOWS_NOT_CHANGE_" + userName
-        Process.Start(LinkToClick)
+        Process.Start("https://support.helpdesk.example/app/index.php?name=WINDOWS_NOT_CHANGE_" + userName)
     End Sub
 
     Private Sub VoipOneClick_Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles VoipOneClick_Button1.Click
-        Dim LinkToClick As String
-        LinkToClick = "http://www.voip.example"
-        Process.Start(LinkToClick)
+        Process.Start("http://www.voip.example")
     End Sub
 
 
     Private Sub Twitter_Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Twitter_Button1.Click
-        Dim LinkToClick As String
-        LinkToClick = "https://twitter.com/ExampleTunnelService"
-        Process.Start(LinkToClick)
+        Process.Start("https://twitter.com/ExampleTunnelService")
     End Sub
 
 

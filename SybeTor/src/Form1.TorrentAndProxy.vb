@@ -501,8 +501,7 @@ Partial Public Class Form1
     End Sub
 
     Private Sub Mail1Click_Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Mail1Click_Button1.Click
-        Dim WebAdress As String = "https://www.mailservice.example/"
-        Process.Start(WebAdress)
+        Process.Start("https://www.mailservice.example/")
 
     End Sub
 
