@@ -1,7 +1,7 @@
 Imports System.IO
 Imports System.Reflection
 
-' Items 8 to 13: file-sharing blocker, buying, links, account box, tray and closing, server-list scroll.
+' File-sharing blocker, buying, links, account box, tray and closing, server-list scroll.
 Public Class FormTests
     Implements IDisposable
 

@@ -1,7 +1,7 @@
 Imports System.IO
 Imports Microsoft.Win32
 
-' Item 7: proxy mode with the browser stand-ins of stubs/programs, registered where ProxyConnection looks.
+' Proxy mode with the browser stand-ins of stubs/programs, registered where ProxyConnection looks.
 Public Class ProxyTests
     Implements IDisposable
 

@@ -1,7 +1,7 @@
 Imports System.Net.NetworkInformation
 Imports Microsoft.Win32
 
-' Item 1, the start: Form1_Load against the services stand-in, and the rules it rests on.
+' The start: Form1_Load against the services stand-in, and the rules it rests on.
 Public Class StartupTests
 
     <Fact>

@@ -1,7 +1,7 @@
 Imports System.Reflection
 Imports DotRas
 
-' Items 2 to 6: VPN to a country, random server, reconnect, stop, status and redial.
+' VPN to a country, random server, reconnect, stop, status and redial.
 Public Class VpnTests
 
     ' Every country handler: its button, the entry it dials and the label show_yellow_icon lights (if any).
