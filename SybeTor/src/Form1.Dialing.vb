@@ -389,8 +389,8 @@ Partial Public Class Form1
         Dim RetVal As IntPtr
         Dim handle As IntPtr = GetDesktopWindow()
 
-        ' A show command of 1 is the normal window. The return value is not checked.
-        RetVal = ShellExecute(handle, "Open", URL, "", "", 1)
+        ' The return value is not checked.
+        RetVal = ShellExecute(handle, "Open", URL, "", "", SW_SHOWNORMAL)
 
     End Sub
 
