@@ -505,7 +505,7 @@ Partial Public Class Form1
 
 
         Catch ex As Exception
-            MessageBox.Show(ex.Message.ToString)
+            MessageBox.Show(ex.Message)
         End Try
 
     End Sub
