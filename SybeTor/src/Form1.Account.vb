@@ -462,7 +462,7 @@ Partial Public Class Form1
         ' Return the hexadecimal string.
         Return sBuilder.ToString()
     End Function 'GetMd5Hash
-    Private Sub clear_yellow_icon()
+    Private Sub clear_server_highlight()
         lblrandom.ForeColor = Color.Black
         lblusa.ForeColor = Color.Black
         lblcanada.ForeColor = Color.Black

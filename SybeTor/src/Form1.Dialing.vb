@@ -12,7 +12,7 @@ Partial Public Class Form1
     ''' Names must match exactly, case included. An unknown name changes nothing, and each match
     ''' turns its label green, sets the flag and shows the IP menu item.
     ''' </summary>
-    Private Sub show_yellow_icon(ByVal entryname As String)
+    Private Sub highlight_server(ByVal entryname As String)
 
         ' Icon Check 1 - Random
         If entryname = "Vpn-RND" Then
@@ -180,7 +180,7 @@ Partial Public Class Form1
             lstatus.Text = ex.ToString
         End Try
         ' The flag and label are shown as soon as the dial starts, before the result is known.
-        Call show_yellow_icon(entryname)
+        Call highlight_server(entryname)
 
 
         Me.Cursor = Cursors.WaitCursor
@@ -323,7 +323,7 @@ Partial Public Class Form1
             Call Shell(commandText, AppWinStyle.MinimizedNoFocus)
 
         End If
-        Call clear_yellow_icon()
+        Call clear_server_highlight()
         Me.Cursor = Cursors.Default
     End Sub
 

@@ -4,7 +4,7 @@ Imports DotRas
 ' VPN to a country, random server, reconnect, stop, status and redial.
 Public Class VpnTests
 
-    ' Every country handler: its button, the entry it dials and the label show_yellow_icon lights (if any).
+    ' Every country handler: its button, the entry it dials and the label highlight_server lights (if any).
     Private Shared ReadOnly Countries As String(,) = {
         {"usa_Button", "Vpn-US", "lblusa"}, {"Canada_Button", "Vpn-CA", "lblcanada"}, {"Australia_Button", "Vpn-AU", "lblaustralia"},
         {"uk_Button", "Vpn-UK", "lbluk"}, {"France_Button", "Vpn-FR", "lblfrance"}, {"Germany_Button", "Vpn-DE", "lblgermany"},
