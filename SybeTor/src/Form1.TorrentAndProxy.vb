@@ -187,8 +187,8 @@ Partial Public Class Form1
                 stream.Close()
                 reader.Close()
             End Using
-        Catch webex As System.Exception
-            MessageBox.Show(webex.Message)
+        Catch ex As System.Exception
+            MessageBox.Show(ex.Message)
 
         End Try
 
