@@ -253,14 +253,14 @@ Partial Public Class Form1
                 ' this point.
                 proxyname = getServerAddressByName(lastServerIpUsed)
                 proxyip = getipaddressbyname(lastServerIpUsed)
-                Dim proxy As String = AuthenticateProxy(proxyname)
+                Dim authResult As String = AuthenticateProxy(proxyname)
 
-                If proxy = "OK" Then
+                If authResult = "OK" Then
                     ProxyConnection(proxyname, proxyip)
                     Cursor = Cursors.Default
                     lipaddress.Text = My.Resources.YourIpAddress & proxyip
                     lipaddress.BackColor = Color.Green
-                ElseIf proxy = "KO" Then
+                ElseIf authResult = "KO" Then
                     Cursor = Cursors.Default
                     MsgBox(My.Resources.ProxyConnError)
                 End If
@@ -298,14 +298,14 @@ Partial Public Class Form1
                 Cursor = Cursors.WaitCursor
                 proxyname = getServerAddressByName(lastServerIpUsed)
                 proxyip = getipaddressbyname(lastServerIpUsed)
-                Dim proxy As String = AuthenticateProxy(proxyname)
+                Dim authResult As String = AuthenticateProxy(proxyname)
 
-                If proxy = "OK" Then
+                If authResult = "OK" Then
                     ProxyConnection(proxyname, proxyip)
                     Cursor = Cursors.Default
                     lipaddress.Text = My.Resources.YourIpAddress & proxyip
                     lipaddress.BackColor = Color.Green
-                ElseIf proxy = "KO" Then
+                ElseIf authResult = "KO" Then
                     Cursor = Cursors.Default
                     MsgBox(My.Resources.ProxyConnError)
                 End If
@@ -336,14 +336,14 @@ Partial Public Class Form1
                 Cursor = Cursors.WaitCursor
                 proxyname = getServerAddressByName(lastServerIpUsed)
                 proxyip = getipaddressbyname(lastServerIpUsed)
-                Dim proxy As String = AuthenticateProxy(proxyname)
+                Dim authResult As String = AuthenticateProxy(proxyname)
 
-                If proxy = "OK" Then
+                If authResult = "OK" Then
                     ProxyConnection(proxyname, proxyip)
                     Cursor = Cursors.Default
                     lipaddress.Text = My.Resources.YourIpAddress & proxyip
                     lipaddress.BackColor = Color.Green
-                ElseIf proxy = "KO" Then
+                ElseIf authResult = "KO" Then
                     Cursor = Cursors.Default
                     MsgBox(My.Resources.ProxyConnError)
                 End If
@@ -379,14 +379,14 @@ Partial Public Class Form1
                 Cursor = Cursors.WaitCursor
                 proxyname = getServerAddressByName(lastServerIpUsed)
                 proxyip = getipaddressbyname(lastServerIpUsed)
-                Dim proxy As String = AuthenticateProxy(proxyname)
+                Dim authResult As String = AuthenticateProxy(proxyname)
 
-                If proxy = "OK" Then
+                If authResult = "OK" Then
                     ProxyConnection(proxyname, proxyip)
                     Cursor = Cursors.Default
                     lipaddress.Text = My.Resources.YourIpAddress & proxyip
                     lipaddress.BackColor = Color.Green
-                ElseIf proxy = "KO" Then
+                ElseIf authResult = "KO" Then
                     Cursor = Cursors.Default
                     MsgBox(My.Resources.ProxyConnError)
                 End If
@@ -418,14 +418,14 @@ Partial Public Class Form1
                 Cursor = Cursors.WaitCursor
                 proxyname = getServerAddressByName(lastServerIpUsed)
                 proxyip = getipaddressbyname(lastServerIpUsed)
-                Dim proxy As String = AuthenticateProxy(proxyname)
+                Dim authResult As String = AuthenticateProxy(proxyname)
 
-                If proxy = "OK" Then
+                If authResult = "OK" Then
                     ProxyConnection(proxyname, proxyip)
                     Cursor = Cursors.Default
                     lipaddress.Text = My.Resources.YourIpAddress & proxyip
                     lipaddress.BackColor = Color.Green
-                ElseIf proxy = "KO" Then
+                ElseIf authResult = "KO" Then
                     Cursor = Cursors.Default
                     MsgBox(My.Resources.ProxyConnError)
                 End If
@@ -456,14 +456,14 @@ Partial Public Class Form1
                 Cursor = Cursors.WaitCursor
                 proxyname = getServerAddressByName(lastServerIpUsed)
                 proxyip = getipaddressbyname(lastServerIpUsed)
-                Dim proxy As String = AuthenticateProxy(proxyname)
+                Dim authResult As String = AuthenticateProxy(proxyname)
 
-                If proxy = "OK" Then
+                If authResult = "OK" Then
                     ProxyConnection(proxyname, proxyip)
                     Cursor = Cursors.Default
                     lipaddress.Text = My.Resources.YourIpAddress & proxyip
                     lipaddress.BackColor = Color.Green
-                ElseIf proxy = "KO" Then
+                ElseIf authResult = "KO" Then
                     Cursor = Cursors.Default
                     MsgBox(My.Resources.ProxyConnError)
                 End If
@@ -494,14 +494,14 @@ Partial Public Class Form1
                 Cursor = Cursors.WaitCursor
                 proxyname = getServerAddressByName(lastServerIpUsed)
                 proxyip = getipaddressbyname(lastServerIpUsed)
-                Dim proxy As String = AuthenticateProxy(proxyname)
+                Dim authResult As String = AuthenticateProxy(proxyname)
 
-                If proxy = "OK" Then
+                If authResult = "OK" Then
                     ProxyConnection(proxyname, proxyip)
                     Cursor = Cursors.Default
                     lipaddress.Text = My.Resources.YourIpAddress & proxyip
                     lipaddress.BackColor = Color.Green
-                ElseIf proxy = "KO" Then
+                ElseIf authResult = "KO" Then
                     Cursor = Cursors.Default
                     MsgBox(My.Resources.ProxyConnError)
                 End If
@@ -532,14 +532,14 @@ Partial Public Class Form1
                 Cursor = Cursors.WaitCursor
                 proxyname = getServerAddressByName(lastServerIpUsed)
                 proxyip = getipaddressbyname(lastServerIpUsed)
-                Dim proxy As String = AuthenticateProxy(proxyname)
+                Dim authResult As String = AuthenticateProxy(proxyname)
 
-                If proxy = "OK" Then
+                If authResult = "OK" Then
                     ProxyConnection(proxyname, proxyip)
                     Cursor = Cursors.Default
                     lipaddress.Text = My.Resources.YourIpAddress & proxyip
                     lipaddress.BackColor = Color.Green
-                ElseIf proxy = "KO" Then
+                ElseIf authResult = "KO" Then
                     Cursor = Cursors.Default
                     MsgBox(My.Resources.ProxyConnError)
                 End If
@@ -569,14 +569,14 @@ Partial Public Class Form1
                 Cursor = Cursors.WaitCursor
                 proxyname = getServerAddressByName(lastServerIpUsed)
                 proxyip = getipaddressbyname(lastServerIpUsed)
-                Dim proxy As String = AuthenticateProxy(proxyname)
+                Dim authResult As String = AuthenticateProxy(proxyname)
 
-                If proxy = "OK" Then
+                If authResult = "OK" Then
                     ProxyConnection(proxyname, proxyip)
                     Cursor = Cursors.Default
                     lipaddress.Text = My.Resources.YourIpAddress & proxyip
                     lipaddress.BackColor = Color.Green
-                ElseIf proxy = "KO" Then
+                ElseIf authResult = "KO" Then
                     Cursor = Cursors.Default
                     MsgBox(My.Resources.ProxyConnError)
                 End If
@@ -607,14 +607,14 @@ Partial Public Class Form1
                 Cursor = Cursors.WaitCursor
                 proxyname = getServerAddressByName(lastServerIpUsed)
                 proxyip = getipaddressbyname(lastServerIpUsed)
-                Dim proxy As String = AuthenticateProxy(proxyname)
+                Dim authResult As String = AuthenticateProxy(proxyname)
 
-                If proxy = "OK" Then
+                If authResult = "OK" Then
                     ProxyConnection(proxyname, proxyip)
                     Cursor = Cursors.Default
                     lipaddress.Text = My.Resources.YourIpAddress & proxyip
                     lipaddress.BackColor = Color.Green
-                ElseIf proxy = "KO" Then
+                ElseIf authResult = "KO" Then
                     Cursor = Cursors.Default
                     MsgBox(My.Resources.ProxyConnError)
                 End If
@@ -645,14 +645,14 @@ Partial Public Class Form1
                 Cursor = Cursors.WaitCursor
                 proxyname = getServerAddressByName(lastServerIpUsed)
                 proxyip = getipaddressbyname(lastServerIpUsed)
-                Dim proxy As String = AuthenticateProxy(proxyname)
+                Dim authResult As String = AuthenticateProxy(proxyname)
 
-                If proxy = "OK" Then
+                If authResult = "OK" Then
                     ProxyConnection(proxyname, proxyip)
                     Cursor = Cursors.Default
                     lipaddress.Text = My.Resources.YourIpAddress & proxyip
                     lipaddress.BackColor = Color.Green
-                ElseIf proxy = "KO" Then
+                ElseIf authResult = "KO" Then
                     Cursor = Cursors.Default
                     MsgBox(My.Resources.ProxyConnError)
                 End If
@@ -683,14 +683,14 @@ Partial Public Class Form1
                 Cursor = Cursors.WaitCursor
                 proxyname = getServerAddressByName(lastServerIpUsed)
                 proxyip = getipaddressbyname(lastServerIpUsed)
-                Dim proxy As String = AuthenticateProxy(proxyname)
+                Dim authResult As String = AuthenticateProxy(proxyname)
 
-                If proxy = "OK" Then
+                If authResult = "OK" Then
                     ProxyConnection(proxyname, proxyip)
                     Cursor = Cursors.Default
                     lipaddress.Text = My.Resources.YourIpAddress & proxyip
                     lipaddress.BackColor = Color.Green
-                ElseIf proxy = "KO" Then
+                ElseIf authResult = "KO" Then
                     Cursor = Cursors.Default
                     MsgBox(My.Resources.ProxyConnError)
                 End If
