@@ -562,8 +562,6 @@ Partial Public Class Form1
 
         Dim url As String
 
-        Dim retry As Integer = 0
-
         strContents = ""
 
         url = garrofenurl & "/sybetor_myipaddress.php"
@@ -683,8 +681,6 @@ Partial Public Class Form1
         Dim strContents As String
 
         Dim url As String
-
-        Dim retry As Integer = 0
 
 
         strContents = ""
