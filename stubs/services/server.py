@@ -24,7 +24,7 @@ DNS_HOST = "dns.vpnresolver.example"
 NOT_POISONED = [("203.0.113.24", "test.garrofen.example"), ("203.0.113.24", "test.sybetor.example")]
 
 # The stand-in's VPN server list: every host name the server buttons hand to
-# addVpnConfiguration / getipaddressbyname / getServerAddressByName (Form1.6.vb, Form1.7.vb).
+# addVpnConfiguration / getipaddressbyname / getServerAddressByName (Form1.MenuAndServers.vb, Form1.ServersAndPurchase.vb).
 SERVERS = """
 ip-us.tunnel.example ip-ca.tunnel.example ip-au.tunnel.example ip-uk.tunnel.example
 l2tp-uk.tunnel.example ip-fr.tunnel.example ip-de.tunnel.example ip-se.tunnel.example
