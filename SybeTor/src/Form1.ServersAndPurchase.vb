@@ -26,9 +26,7 @@ Partial Public Class Form1
         ' The busy check runs before disconnectVpn, so a dial already in progress is left alone
         ' and only the message is shown.
         If Dialer.IsBusy Then
-            Dim message As String
-            message = My.Resources.AlreadyConnection
-            MsgBox(message)
+            MsgBox(My.Resources.AlreadyConnection)
             Exit Sub
         End If
 
@@ -60,9 +58,7 @@ Partial Public Class Form1
                 lipaddress.BackColor = Color.Green
             ElseIf (authResult = "KO") Then
                 Me.Cursor = Cursors.Default
-                Dim message As String
-                message = My.Resources.ProxyConnError
-                MsgBox(message)
+                MsgBox(My.Resources.ProxyConnError)
             End If
         End If
 
@@ -86,9 +82,7 @@ Partial Public Class Form1
         End If
 
         If Dialer.IsBusy Then
-            Dim message As String
-            message = My.Resources.AlreadyConnection
-            MsgBox(message)
+            MsgBox(My.Resources.AlreadyConnection)
             Exit Sub
         End If
 
@@ -113,9 +107,7 @@ Partial Public Class Form1
                 lipaddress.BackColor = Color.Green
             ElseIf (authResult = "KO") Then
                 Me.Cursor = Cursors.Default
-                Dim message As String
-                message = My.Resources.ProxyConnError
-                MsgBox(message)
+                MsgBox(My.Resources.ProxyConnError)
             End If
         End If
 
@@ -139,9 +131,7 @@ Partial Public Class Form1
         End If
 
         If Dialer.IsBusy Then
-            Dim message As String
-            message = My.Resources.AlreadyConnection
-            MsgBox(message)
+            MsgBox(My.Resources.AlreadyConnection)
             Exit Sub
         End If
 
@@ -166,9 +156,7 @@ Partial Public Class Form1
                 lipaddress.BackColor = Color.Green
             ElseIf (authResult = "KO") Then
                 Me.Cursor = Cursors.Default
-                Dim message As String
-                message = My.Resources.ProxyConnError
-                MsgBox(message)
+                MsgBox(My.Resources.ProxyConnError)
             End If
         End If
 
@@ -192,9 +180,7 @@ Partial Public Class Form1
         End If
 
         If Dialer.IsBusy Then
-            Dim message As String
-            message = My.Resources.AlreadyConnection
-            MsgBox(message)
+            MsgBox(My.Resources.AlreadyConnection)
             Exit Sub
         End If
 
@@ -219,9 +205,7 @@ Partial Public Class Form1
                 lipaddress.BackColor = Color.Green
             ElseIf (authResult = "KO") Then
                 Me.Cursor = Cursors.Default
-                Dim message As String
-                message = My.Resources.ProxyConnError
-                MsgBox(message)
+                MsgBox(My.Resources.ProxyConnError)
             End If
         End If
 
@@ -245,9 +229,7 @@ Partial Public Class Form1
         End If
 
         If Dialer.IsBusy Then
-            Dim message As String
-            message = My.Resources.AlreadyConnection
-            MsgBox(message)
+            MsgBox(My.Resources.AlreadyConnection)
             Exit Sub
         End If
 
@@ -272,9 +254,7 @@ Partial Public Class Form1
                 lipaddress.BackColor = Color.Green
             ElseIf (authResult = "KO") Then
                 Me.Cursor = Cursors.Default
-                Dim message As String
-                message = My.Resources.ProxyConnError
-                MsgBox(message)
+                MsgBox(My.Resources.ProxyConnError)
             End If
         End If
 
@@ -298,9 +278,7 @@ Partial Public Class Form1
         End If
 
         If Dialer.IsBusy Then
-            Dim message As String
-            message = My.Resources.AlreadyConnection
-            MsgBox(message)
+            MsgBox(My.Resources.AlreadyConnection)
             Exit Sub
         End If
 
@@ -325,9 +303,7 @@ Partial Public Class Form1
                 lipaddress.BackColor = Color.Green
             ElseIf (authResult = "KO") Then
                 Me.Cursor = Cursors.Default
-                Dim message As String
-                message = My.Resources.ProxyConnError
-                MsgBox(message)
+                MsgBox(My.Resources.ProxyConnError)
             End If
         End If
 
@@ -351,9 +327,7 @@ Partial Public Class Form1
         End If
 
         If Dialer.IsBusy Then
-            Dim message As String
-            message = My.Resources.AlreadyConnection
-            MsgBox(message)
+            MsgBox(My.Resources.AlreadyConnection)
             Exit Sub
         End If
 
@@ -378,9 +352,7 @@ Partial Public Class Form1
                 lipaddress.BackColor = Color.Green
             ElseIf (authResult = "KO") Then
                 Me.Cursor = Cursors.Default
-                Dim message As String
-                message = My.Resources.ProxyConnError
-                MsgBox(message)
+                MsgBox(My.Resources.ProxyConnError)
             End If
         End If
 
@@ -404,9 +376,7 @@ Partial Public Class Form1
         End If
 
         If Dialer.IsBusy Then
-            Dim message As String
-            message = My.Resources.AlreadyConnection
-            MsgBox(message)
+            MsgBox(My.Resources.AlreadyConnection)
             Exit Sub
         End If
 
@@ -431,9 +401,7 @@ Partial Public Class Form1
                 lipaddress.BackColor = Color.Green
             ElseIf (authResult = "KO") Then
                 Me.Cursor = Cursors.Default
-                Dim message As String
-                message = My.Resources.ProxyConnError
-                MsgBox(message)
+                MsgBox(My.Resources.ProxyConnError)
             End If
         End If
 
@@ -457,9 +425,7 @@ Partial Public Class Form1
         End If
 
         If Dialer.IsBusy Then
-            Dim message As String
-            message = My.Resources.AlreadyConnection
-            MsgBox(message)
+            MsgBox(My.Resources.AlreadyConnection)
             Exit Sub
         End If
 
@@ -484,9 +450,7 @@ Partial Public Class Form1
                 lipaddress.BackColor = Color.Green
             ElseIf (authResult = "KO") Then
                 Me.Cursor = Cursors.Default
-                Dim message As String
-                message = My.Resources.ProxyConnError
-                MsgBox(message)
+                MsgBox(My.Resources.ProxyConnError)
             End If
         End If
 
@@ -510,9 +474,7 @@ Partial Public Class Form1
         End If
 
         If Dialer.IsBusy Then
-            Dim message As String
-            message = My.Resources.AlreadyConnection
-            MsgBox(message)
+            MsgBox(My.Resources.AlreadyConnection)
             Exit Sub
         End If
 
@@ -537,9 +499,7 @@ Partial Public Class Form1
                 lipaddress.BackColor = Color.Green
             ElseIf (authResult = "KO") Then
                 Me.Cursor = Cursors.Default
-                Dim message As String
-                message = My.Resources.ProxyConnError
-                MsgBox(message)
+                MsgBox(My.Resources.ProxyConnError)
             End If
         End If
 
@@ -563,9 +523,7 @@ Partial Public Class Form1
         End If
 
         If Dialer.IsBusy Then
-            Dim message As String
-            message = My.Resources.AlreadyConnection
-            MsgBox(message)
+            MsgBox(My.Resources.AlreadyConnection)
             Exit Sub
         End If
 
@@ -590,9 +548,7 @@ Partial Public Class Form1
                 lipaddress.BackColor = Color.Green
             ElseIf (authResult = "KO") Then
                 Me.Cursor = Cursors.Default
-                Dim message As String
-                message = My.Resources.ProxyConnError
-                MsgBox(message)
+                MsgBox(My.Resources.ProxyConnError)
             End If
         End If
     End Sub
@@ -615,9 +571,7 @@ Partial Public Class Form1
         End If
 
         If Dialer.IsBusy Then
-            Dim message As String
-            message = My.Resources.AlreadyConnection
-            MsgBox(message)
+            MsgBox(My.Resources.AlreadyConnection)
             Exit Sub
         End If
 
@@ -642,9 +596,7 @@ Partial Public Class Form1
                 lipaddress.BackColor = Color.Green
             ElseIf (authResult = "KO") Then
                 Me.Cursor = Cursors.Default
-                Dim message As String
-                message = My.Resources.ProxyConnError
-                MsgBox(message)
+                MsgBox(My.Resources.ProxyConnError)
             End If
         End If
 
@@ -668,9 +620,7 @@ Partial Public Class Form1
         End If
 
         If Dialer.IsBusy Then
-            Dim message As String
-            message = My.Resources.AlreadyConnection
-            MsgBox(message)
+            MsgBox(My.Resources.AlreadyConnection)
             Exit Sub
         End If
 
@@ -695,9 +645,7 @@ Partial Public Class Form1
                 lipaddress.BackColor = Color.Green
             ElseIf (authResult = "KO") Then
                 Me.Cursor = Cursors.Default
-                Dim message As String
-                message = My.Resources.ProxyConnError
-                MsgBox(message)
+                MsgBox(My.Resources.ProxyConnError)
             End If
         End If
 
@@ -721,9 +669,7 @@ Partial Public Class Form1
         End If
 
         If Dialer.IsBusy Then
-            Dim message As String
-            message = My.Resources.AlreadyConnection
-            MsgBox(message)
+            MsgBox(My.Resources.AlreadyConnection)
             Exit Sub
         End If
 
@@ -748,9 +694,7 @@ Partial Public Class Form1
                 lipaddress.BackColor = Color.Green
             ElseIf (authResult = "KO") Then
                 Me.Cursor = Cursors.Default
-                Dim message As String
-                message = My.Resources.ProxyConnError
-                MsgBox(message)
+                MsgBox(My.Resources.ProxyConnError)
             End If
         End If
 
@@ -774,9 +718,7 @@ Partial Public Class Form1
         End If
 
         If Dialer.IsBusy Then
-            Dim message As String
-            message = My.Resources.AlreadyConnection
-            MsgBox(message)
+            MsgBox(My.Resources.AlreadyConnection)
             Exit Sub
         End If
 
@@ -801,9 +743,7 @@ Partial Public Class Form1
                 lipaddress.BackColor = Color.Green
             ElseIf (authResult = "KO") Then
                 Me.Cursor = Cursors.Default
-                Dim message As String
-                message = My.Resources.ProxyConnError
-                MsgBox(message)
+                MsgBox(My.Resources.ProxyConnError)
             End If
         End If
 
@@ -827,9 +767,7 @@ Partial Public Class Form1
         End If
 
         If Dialer.IsBusy Then
-            Dim message As String
-            message = My.Resources.AlreadyConnection
-            MsgBox(message)
+            MsgBox(My.Resources.AlreadyConnection)
             Exit Sub
         End If
 
@@ -856,9 +794,7 @@ Partial Public Class Form1
                 lipaddress.BackColor = Color.Green
             ElseIf (authResult = "KO") Then
                 Me.Cursor = Cursors.Default
-                Dim message As String
-                message = My.Resources.ProxyConnError
-                MsgBox(message)
+                MsgBox(My.Resources.ProxyConnError)
             End If
         End If
 
